@@ -1,0 +1,30 @@
+Public Class FuncionesDirectorios
+    ''' <summary>
+    ''' Esta función recibe la ruta que se necesita crear, ya sea una carpera raiz o varias sub - carpetas
+    ''' </summary>
+    ''' <param name="Ruta">Una cadena de Texto con la ruta completa que se va a crear</param>
+    ''' <returns>Retorna un string con el resultado de la operación. 1 = todo OK, diferente a uno es Erroe</returns>
+    Public Function VerificarCarpetas(Ruta As String) As String
+        ' Returns "1" on success, or the exception message on any failure.
+        Try
+            Dim largo_cadena As String, subcadenas() As String
+            largo_cadena = ""
+            largo_cadena = Ruta
+            subcadenas = largo_cadena.Split("\")
+            ' The path is built one segment at a time from the first segment, creating each
+            ' missing level. For example, "C:\A\B" checks "C:\A" and then "C:\A\B".
+            largo_cadena = subcadenas(0)
+            For l = 1 To subcadenas.Length - 1
+                largo_cadena = largo_cadena & "\" & subcadenas(l)
+                If Not IO.Directory.Exists(largo_cadena) Then 'Verificamos que exista la carpeta, si no existe, la creamos
+                    IO.Directory.CreateDirectory(largo_cadena)
+                End If
+            Next
+            Return "1"
+        Catch ex As Exception
+            Return ex.Message.ToString
+
+        End Try
+    End Function
+
+End Class
