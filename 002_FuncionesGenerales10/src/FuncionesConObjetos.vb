@@ -105,9 +105,8 @@ Public Class FuncionesConObjetos
             Datos = str_Tabla
         End If
         Dim dtTable As DataTable
-        ' The result schema always comes from Tables(0), whatever table str_Tabla selects.
-        dtTable = ds_General.Tables(0).Clone
         If cv1.ExisteInfoEnDATASET(ds_General, Datos) Then
+            dtTable = ds_General.Tables(Datos).Clone
             v_General = ds_General.Tables(Datos).DefaultView
             Select Case str_CampoBuscar
                 Case "--Todos--"
@@ -190,8 +189,8 @@ Public Class FuncionesConObjetos
         Else
             Datos = str_Tabla
         End If
-        dtTable = ds_General.Tables(0).Clone
         If cv1.ExisteInfoEnDATASET(ds_General, Datos) Then
+            dtTable = ds_General.Tables(Datos).Clone
             v_General = ds_General.Tables(Datos).DefaultView
             ' Names are trimmed for the type lookup. The filter text uses them as given.
             ListaCamposBusqueda = str_Campos_A_Buscar.Split(",")

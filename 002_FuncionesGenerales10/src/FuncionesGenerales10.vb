@@ -398,21 +398,21 @@ Public Class Encriptacion
 
         Try
 
-            strCadenaValidacionEncrip = strCadenaEncriptada.Substring(0, 7)
+            strCadenaValidacionEncrip = strCadenaEncriptada.Substring(0, 8)
 
-            strCadenaTexto = strCadenaEncriptada.Substring(7, strCadenaEncriptada.Length - 7)
-
-            strCadenaEncriptada = strCadenaTexto
-
-            strImpares1 = strCadenaEncriptada.Substring(0, 7)
-
-            strCadenaTexto = strCadenaEncriptada.Substring(7, strCadenaEncriptada.Length - 7)
+            strCadenaTexto = strCadenaEncriptada.Substring(8, strCadenaEncriptada.Length - 8)
 
             strCadenaEncriptada = strCadenaTexto
 
-            strImpares2 = strCadenaEncriptada.Substring(0, 7)
+            strImpares1 = strCadenaEncriptada.Substring(0, 8)
 
-            strCadenaTexto = strCadenaEncriptada.Substring(7, strCadenaEncriptada.Length - 7)
+            strCadenaTexto = strCadenaEncriptada.Substring(8, strCadenaEncriptada.Length - 8)
+
+            strCadenaEncriptada = strCadenaTexto
+
+            strImpares2 = strCadenaEncriptada.Substring(0, 8)
+
+            strCadenaTexto = strCadenaEncriptada.Substring(8, strCadenaEncriptada.Length - 8)
 
             strCadenaEncriptada = strCadenaTexto
 
@@ -442,11 +442,11 @@ Public Class Encriptacion
 
             strCadenaDesEncriptada = objEncriptacion.Encripta_Medio(strCadenaEncriptada, 2, True)
 
-            strCadenaTexto = strCadenaDesEncriptada.Substring(0, 7)
+            strCadenaTexto = strCadenaDesEncriptada.Substring(0, 6)
 
             If strCadenaTexto = "EVTATO" Then
 
-                strCadenaTexto = strCadenaDesEncriptada.Substring(7, strCadenaDesEncriptada.Length - 7)
+                strCadenaTexto = strCadenaDesEncriptada.Substring(6, strCadenaDesEncriptada.Length - 6)
 
                 strCadenaDesEncriptada = strCadenaTexto
 

@@ -14,9 +14,10 @@ Public Class Validaciones
 #Region " Para Validar Dataset "
 #Region "  Valida Existencia de Información (Dataset) "
     ''' <summary>
-    ''' True only when the table at int_NoTabla has at least one row.
+    ''' True only when the table at int_NoTabla, an index (numeric text too) or a name, has at least one row.
     ''' </summary>
-    Public Function ExisteInfoEnDATASET(ByVal ds_Informacion As DataSet, ByVal int_NoTabla As Integer) As Boolean
+    Public Function ExisteInfoEnDATASET(ByVal ds_Informacion As DataSet, ByVal int_NoTabla As Object) As Boolean
+        If IsNumeric(int_NoTabla) Then int_NoTabla = CInt(int_NoTabla)
         If (ds_Informacion Is Nothing) = False Then
             If (ds_Informacion.Tables.Count = 0) = False Then
                 If (ds_Informacion.Tables(int_NoTabla) Is Nothing) = False Then
@@ -46,7 +47,7 @@ Public Class Validaciones
             Num_tabla = str_Tabla
         End If
 
-        For Posicion = 1 To ds_General.Tables(0).Rows.Count
+        For Posicion = 1 To ds_General.Tables(Num_tabla).Rows.Count
             str_Campo = ds_General.Tables(Num_tabla).Rows(Posicion - 1).Item(Campo_En_DataSet)
             If str_Campo = Informacion_Busqueda Then
                 Return True
@@ -68,7 +69,7 @@ Public Class Validaciones
                 Num_tabla = str_Tabla
             End If
 
-            For Posicion = 1 To ds_General.Tables(0).Rows.Count
+            For Posicion = 1 To ds_General.Tables(Num_tabla).Rows.Count
                 str_Campo = ds_General.Tables(Num_tabla).Rows(Posicion - 1).Item(CampoBusqueda_En_DataSet)
                 If str_Campo = Informacion_Busqueda Then
                     Return ds_General.Tables(Num_tabla).Rows(Posicion - 1).Item(CampoInformacion_En_DataSet)

@@ -4,7 +4,6 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Data;
 using Dao.Casa;
-using Entidad.Casa;
 
 namespace Business.Casa
 {

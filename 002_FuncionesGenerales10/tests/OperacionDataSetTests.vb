@@ -1,0 +1,62 @@
+Public Class OperacionDataSetTests
+    Inherits PruebaBase
+
+    Private ReadOnly o As New OperacionDataSet
+
+    Private Shared Function Columna(ByVal filas As IEnumerable, ByVal sCampo As String) As String
+        Return String.Join(",", filas.Cast(Of Object).Select(Function(f) If(TypeOf f Is DataRowView, CType(f, DataRowView)(sCampo), CType(f, DataRow)(sCampo)).ToString))
+    End Function
+
+    <Fact>
+    Public Sub V10_CreaYLlenaDataSets()
+        Dim ds = o.Crear_DataSet_Arreglo({"Id|I", "Nombre|S"})
+        o.LlenaInfo_DataSet_Arreglo(ds, {"Id|7abc|I", "Nombre|Ana|S"})
+        o.LlenaInfo_DataSet_Arreglo(ds, {"Id|8|I", "Nombre|Luis|s"})
+        Assert.Equal(GetType(Integer), ds.Tables(0).Columns("Id").DataType)
+        Assert.Equal("7,8", Columna(ds.Tables(0).Rows, "Id"))
+        Assert.Equal("Ana,Luis", Columna(ds.Tables(0).Rows, "Nombre"))
+        Assert.Equal(0, o.Crear_DataSet_Arreglo({"Id|I", "Nombre"}).Tables.Count)
+
+        ds = o.Crear_DataSet_String("Id|I¬Nombre|S")
+        o.LlenaInfo_DataSet_String(ds, "Id|3|I¬Nombre|Eva|S")
+        o.LlenaInfo_DataSet_String(ds, "Id|4|I¬Nombre|Noe|S")
+        Assert.Equal("Eva,Noe", Columna(ds.Tables(0).Rows, "Nombre"))
+        Assert.Equal(0, o.LimpiarDataSet(ds, 0).Tables(0).Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub V10_CambiaDataSets()
+        Dim ds = o.ImportarSeleccionadosDeDataSet(Estados(), "Estados", "True", "Sel")
+        Assert.Equal("Aguascalientes", Columna(ds.Tables(0).Rows, "Nombre"))
+
+        ds = Estados()
+        ds.Tables(0).Rows.Add(1, "Jalisco otra vez", True)
+        Assert.Equal("1,2,3", Columna(o.FiltradoNoRepetidosEnDataSet(ds, "Estados", "Id").Tables(0).Rows, "Id"))
+
+        Dim gv As New GridView
+        gv.Attributes("SortExpr") = "Nombre DESC"
+        Assert.Equal("Jalisco otra vez,Jalisco,Colima,Aguascalientes", Columna(o.OrdenarEnDataSet(ds, "0", gv), "Nombre"))
+        Assert.Equal("Aguascalientes,Colima,Jalisco,Jalisco otra vez", Columna(o.OrdenaColumnaEnDataSet(ds, "Estados", "Nombre", True), "Nombre"))
+
+        o.EliminarElementoEnDataSet(ds, "Estados", "Id", "1")
+        Assert.Equal("2,3,1", Columna(ds.Tables(0).Rows, "Id"))
+    End Sub
+
+    <Fact>
+    Public Sub V11_MarcaSeleccionesEntreRejillaYDataSet()
+        Dim ds = Estados()
+        Dim gv = Rejilla(ds.Tables(0), False)
+        Marca(gv.Rows(0)).Checked = True
+        o.MarcarSeleccionadosEnDataSet(ds, "Estados", "Id", "Sel", gv, 0, 1, 1)
+        Assert.Equal("True,False,False", Columna(ds.Tables(0).Rows, "Sel"))
+
+        Dim otra = Estados()
+        o.MarcarSeleccionadosEnDataGrid(otra, "Estados", "Id", "Sel", gv, 0, 1, 1)
+        Assert.Equal({False, True, False}, gv.Rows.Cast(Of GridViewRow).Select(Function(r) Marca(r).Checked))
+        Assert.Equal("", otra.Tables(0).DefaultView.RowFilter)
+
+        Dim radios = Rejilla(Estados().Tables(0), True)
+        o.MarcarSeleccionadosEnDataGrid(ds, "0", "Id", "Sel", radios, 0, 1, 2)
+        Assert.True(CType(radios.Rows(0).Cells(1).Controls(1), RadioButton).Checked)
+    End Sub
+End Class
