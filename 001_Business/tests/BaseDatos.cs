@@ -14,18 +14,15 @@ namespace Business.Tests
     {
         public static int Inserta(string sql, params object[] valores)
         {
-            using (var cn = Dao.Conexion.Obtener())
-            using (var cmd = new MySqlCommand(sql, cn))
-            {
-                for (int i = 0; i < valores.Length; i++)
-                    cmd.Parameters.AddWithValue("@p" + i, valores[i]);
-                cn.Open();
-                cmd.ExecuteNonQuery();
-                return (int)cmd.LastInsertedId;
-            }
+            return Convert.ToInt32(Ejecuta(sql, valores, cmd => { cmd.ExecuteNonQuery(); return cmd.LastInsertedId; }));
         }
 
         public static long Cuenta(string sql, params object[] valores)
+        {
+            return Convert.ToInt64(Ejecuta(sql, valores, cmd => cmd.ExecuteScalar()));
+        }
+
+        private static object Ejecuta(string sql, object[] valores, Func<MySqlCommand, object> accion)
         {
             using (var cn = Dao.Conexion.Obtener())
             using (var cmd = new MySqlCommand(sql, cn))
@@ -33,7 +30,7 @@ namespace Business.Tests
                 for (int i = 0; i < valores.Length; i++)
                     cmd.Parameters.AddWithValue("@p" + i, valores[i]);
                 cn.Open();
-                return Convert.ToInt64(cmd.ExecuteScalar());
+                return accion(cmd);
             }
         }
 
