@@ -36,14 +36,14 @@ Public Class CargarDDL
         Dim dFechaR As Integer
         Dim sDescMin As String
 
-        dFechaR = 1
+        dFechaR = 0
         ElementoLLenar.Items.Clear()
         If sIngresarMensaje Then
             ElementoLLenar.Items.Add(New ListItem(sTexto, "0"))
         End If
-        ' Minutes run from 01 to 60 inclusive, with no "00". With bMostrarTitulo the value also
-        ' carries " Minutos", since it always equals the text.
-        While dFechaR <= 60
+        ' Minutes run from 00 to 59. With bMostrarTitulo the value also carries " Minutos", since
+        ' it always equals the text.
+        While dFechaR <= 59
             If bMostrarTitulo = False Then
                 sDescMin = FormateaConceroInicial(dFechaR.ToString)
             Else
@@ -80,13 +80,13 @@ Public Class CargarDDL
         Dim sMinutos As String
         Dim sI_Minutos As String
 
-        dFechaR = 1
+        dFechaR = 0
         ElementoLLenar.Items.Clear()
         If sIngresarMensaje Then
             ElementoLLenar.Items.Add(New ListItem(sTexto, "0"))
         End If
-        ' Hours run from 1 to 23, with no entry for hour 0 or 24. With title, hour 12 shows as "12
-        ' AM" because only hours above 12 get PM.
+        ' Hours run from 0 to 23. In 12-hour format with title, hour 0 shows as "12 AM" and hour 12
+        ' as "12 PM".
         While dFechaR <= 23
 
             ' Validamos si se llena con 00 o 30
@@ -108,20 +108,20 @@ Public Class CargarDDL
 
                 sMostrar = FormateaConceroInicial(dFechaR.ToString)
             Else
-                If dFechaR > 12 Then
+                If dFechaR > 12 Or dFechaR = 0 Then
                     If bMostrarTitulo Then
-                        sMinutos = " PM"
-                        sMostrar = FormateaConceroInicial(CStr(dFechaR - 12))
+                        sMinutos = If(dFechaR = 0, " AM", " PM")
+                        sMostrar = FormateaConceroInicial(CStr(If(dFechaR = 0, 12, dFechaR - 12)))
                     Else
                         sMinutos = ""
-                        ' "X" marks an afternoon hour in 12-hour format without AM/PM, whose label
-                        ' would repeat a morning one. It is skipped below, so that list holds only
-                        ' 01 to 12.
+                        ' "X" marks midnight or an afternoon hour in 12-hour format without
+                        ' AM/PM, whose label would repeat another one. It is skipped below, so
+                        ' that list holds only 01 to 12.
                         sMostrar = "X"
                     End If
                 Else
                     If bMostrarTitulo Then
-                        sMinutos = " AM"
+                        sMinutos = If(dFechaR = 12, " PM", " AM")
                     Else
                         sMinutos = ""
                     End If
@@ -162,17 +162,17 @@ Public Class CargarDDL
 
                     sMostrar = FormateaConceroInicial(dFechaR.ToString)
                 Else
-                    If dFechaR > 12 Then
+                    If dFechaR > 12 Or dFechaR = 0 Then
                         If bMostrarTitulo Then
-                            sMinutos = " PM"
-                            sMostrar = FormateaConceroInicial(CStr(dFechaR - 12))
+                            sMinutos = If(dFechaR = 0, " AM", " PM")
+                            sMostrar = FormateaConceroInicial(CStr(If(dFechaR = 0, 12, dFechaR - 12)))
                         Else
                             sMinutos = ""
                             sMostrar = "X"
                         End If
                     Else
                         If bMostrarTitulo Then
-                            sMinutos = " AM"
+                            sMinutos = If(dFechaR = 12, " PM", " AM")
                         Else
                             sMinutos = ""
                         End If
@@ -210,11 +210,10 @@ Public Class CargarDDL
         Dim dFechaInicial As Date = DateSerial(dAnio, dMes + 1, 0)
         Dim iDiasMes As Integer = Day(dFechaInicial)
 
-        If ApartirDiaActual = False Then
+        If ApartirDiaActual = False Or dMes <> Now.Month Or dAnio <> Now.Year Then
             dFechaR = 1
         Else
-            ' Today's day number is used whatever dMes and dAnio are. If it exceeds iDiasMes, for
-            ' instance day 31 against a 30-day month, only the prompt item is left.
+            ' Today's day number is used only for the current month and year.
             dFechaR = Now.Day
         End If
 
@@ -542,10 +541,10 @@ Public Class CargarDDL
                 ElementoLLenar.Items.Add(New ListItem(sTexto, "0"))
             End If
             ' The value to select must be in the list. An empty sSeleccionarEspecifico selects
-            ' "0", which exists only through the prompt or a key of "0". A value not in the list
-            ' raises an exception that the Catch turns into an extra item.
+            ' "0" when the prompt or a key of "0" holds it. A value not in the list raises an
+            ' exception that the Catch turns into an extra item.
             If sSeleccionarEspecifico = "" Then
-                ElementoLLenar.SelectedValue = "0"
+                If Not ElementoLLenar.Items.FindByValue("0") Is Nothing Then ElementoLLenar.SelectedValue = "0"
             Else
                 ElementoLLenar.SelectedValue = sSeleccionarEspecifico
             End If

@@ -7,7 +7,7 @@ Public Class Cargar_Informacion
         Dim iMinutos As Integer
 
         Dim odLlenarInfo As New OperacionDataSet
-        iMinutos = 1
+        iMinutos = 0
         ' The column spec is "name|type" pairs joined by ¬. Each row string below is
         ' "name|value|type" pairs in the same column order.
         Dim sCadena As String = "Indice|S¬Minutos|S"
@@ -18,8 +18,8 @@ Public Class Cargar_Informacion
             sCadena = "Indice|0|S¬Minutos|" & sTexto & "|S"
             dsMinuto = odLlenarInfo.LlenaInfo_DataSet_String(dsMinuto, sCadena)
         End If
-        ' Minutes run from 1 to 60 inclusive, shown as "01" through "60".
-        While (iMinutos <= 60)
+        ' Minutes run from 0 to 59, shown as "00" through "59".
+        While (iMinutos <= 59)
             Dim sMes As String
             If bMostrarTitulo = False Then
                 sMes = FormateaConceroInicial(iMinutos.ToString)
@@ -111,8 +111,8 @@ Public Class Cargar_Informacion
                 sHoras = FormateaConceroInicial(iHoras.ToString)
             Else
                 ' In 12-hour mode, hours above 12 are shown with 12 subtracted and a PM suffix,
-                ' but only when a title is shown. Without a title they are marked "X" and skipped,
-                ' so only 01 to 12 are listed.
+                ' and hour 12 keeps its number with PM, but only when a title is shown. Without a
+                ' title the hours above 12 are marked "X" and skipped, so only 01 to 12 are listed.
                 If iHoras > 12 Then
                     If bMostrarTitulo = True Then
                         sHorasTexto = " PM"
@@ -123,7 +123,7 @@ Public Class Cargar_Informacion
                     End If
                 Else
                     If bMostrarTitulo = True Then
-                        sHorasTexto = " AM"
+                        sHorasTexto = If(iHoras = 12, " PM", " AM")
                     Else
                         sHorasTexto = ""
                     End If
@@ -171,7 +171,7 @@ Public Class Cargar_Informacion
 
                     Else
                         If bMostrarTitulo = True Then
-                            sHorasTexto = " AM"
+                            sHorasTexto = If(iHoras = 12, " PM", " AM")
                         Else
                             sHorasTexto = ""
                         End If
@@ -222,9 +222,8 @@ Public Class Cargar_Informacion
         iDiasMaximos = Day(dFecha)
         Dim iDiaMinimo As Integer
 
-        If ApartirDiaActual = True Then
-            ' Today's day is taken from the clock whatever dMes and dAnio are. If it is larger
-            ' than that month's length, no day rows are added.
+        If ApartirDiaActual = True And dMes = Now.Month And dAnio = Now.Year Then
+            ' Today's day is taken from the clock only for the current month and year.
             iDiaMinimo = Now.Day
         Else
             iDiaMinimo = 1

@@ -453,7 +453,7 @@ Public Class Formateo
             Else
                 Mas_Mayor_Menor = str_Cantidad
             End If
-            Mas_Mayor_Menor = Mas_Mayor_Menor.TrimStart(",")
+            Mas_Mayor_Menor = Mas_Mayor_Menor.TrimStart(",").Replace("-,", "-")
 
             Return Mas_Mayor_Menor
         Catch ex As Exception
@@ -687,8 +687,6 @@ Public Class Formateo
                             FichaHistorica = FichaHistorica & "@"
                             int_Contador = int_Contador + 2
                             Status_Comienzo_texto = 1
-                        Else
-                            FichaHistorica = FichaHistorica & " "
                         End If
                         FichaHistorica = FichaHistorica & " "
                     Else
@@ -806,7 +804,7 @@ Public Class Formateo
                     pos_Decimal_Numero = Left(pos_Decimal_Numero, int_Decimales)
 
                     Longitud_Res = pos_Decimal_Numero.Length
-                    resultado = Convert.ToDouble(pos_Decimal_Numero)
+                    resultado = Val(pos_Decimal_Numero)
                     resultado = resultado + 1
 
                     ' A carry out of the decimals shows up as one extra digit. Example: "2.995", 2
@@ -835,7 +833,8 @@ Public Class Formateo
                 pos_Decimal_Numero = pos_Decimal_Numero & "0"
                 indice = indice + 1
             End While
-            Redondea_Cantidad = str_Parte_Entera & "." & pos_Decimal_Numero
+            ' With no decimals asked for, only the integer part is returned.
+            Redondea_Cantidad = str_Parte_Entera & If(int_Decimales > 0, "." & pos_Decimal_Numero, "")
             Return Redondea_Cantidad
         Catch ex As Exception
             Return ex.Message.ToString

@@ -101,8 +101,9 @@ Public Class FuncionesArchivosLog
             f_EnviaDato = "1"
         Catch ex As Exception
             ' Any failure comes back as message text in place of "1", so callers must compare the
-            ' result with "1".
+            ' result with "1". A file left open by the failure is closed.
             f_EnviaDato = ex.Message.ToString
+            Try : stream.Close() : Catch : End Try
         End Try
     End Function
     ''' <summary>

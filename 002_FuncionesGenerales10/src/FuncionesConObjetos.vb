@@ -41,22 +41,13 @@ Public Class FuncionesConObjetos
                     ' str_CampoBuscar must be an existing column name of the chosen table.
                     TipoDato = ds_General.Tables(Datos).Columns(str_CampoBuscar).DataType.Name
                     Select Case TipoDato
-                        ' Column types not listed here leave str_ValorBuscar unchanged, and it is
-                        ' applied as the filter exactly as typed.
-                        Case "Decimal", "Int32", "Int16"
+                        Case "Decimal", "Int32", "Int16", "Int64", "Double", "Single"
                             If Not IsNumeric(str_ValorBuscar) Then
                                 Return "Debe Ingresar un valor númerico"
                             End If
-                            ' Only the integer part is compared. For example "$1,234.56" splits to
-                            ' "$1,234", then becomes "1234", giving "Campo = 1234".
-                            Dim Numeros() As String = str_ValorBuscar.Split(".")
-                            If Numeros.Length > 0 Then
-                                str_ValorBuscar = Numeros(0)
-                            End If
-                            str_ValorBuscar = str_ValorBuscar.Replace(",", "")
-                            str_ValorBuscar = str_ValorBuscar.Replace(".", "")
-                            str_ValorBuscar = str_ValorBuscar.Replace("$", "")
-                            str_ValorBuscar = str_CampoBuscar & " = " & str_ValorBuscar
+                            ' The number is read under the current culture and written as the
+                            ' filter reads it. For example "$1,234.56" gives "Campo = 1234.56".
+                            str_ValorBuscar = str_CampoBuscar & " = " & CDec(str_ValorBuscar).ToString(Globalization.CultureInfo.InvariantCulture)
                         Case "String"
                             ' Quotes are doubled so the value stays one literal, and the * at both
                             ' ends matches the text anywhere in the field. For example, O'Neil
@@ -69,6 +60,9 @@ Public Class FuncionesConObjetos
                             ' IsDate only checks the text. The text goes into the filter as typed,
                             ' between single quotes.
                             str_ValorBuscar = str_CampoBuscar & " = '" & str_ValorBuscar & "'"
+                        Case Else
+                            ' Any other type, such as Boolean, compares with the text as one literal.
+                            str_ValorBuscar = str_CampoBuscar & " = '" & str_ValorBuscar.Replace("'", "''") & "'"
                     End Select
             End Select
             v_General.RowFilter = str_ValorBuscar
@@ -114,20 +108,11 @@ Public Class FuncionesConObjetos
                 Case Else
                     TipoDato = ds_General.Tables(Datos).Columns(str_CampoBuscar).DataType.Name
                     Select Case TipoDato
-                        ' This numeric list includes Double but not Int16, unlike
-                        ' BuscarInformacion.
-                        Case "Decimal", "Int32", "Double"
+                        Case "Decimal", "Int32", "Int16", "Int64", "Double", "Single"
                             If Not IsNumeric(str_ValorBuscar) Then
                                 Return "Debe Ingresar un valor númerico"
                             End If
-                            Dim Numeros() As String = str_ValorBuscar.Split(".")
-                            If Numeros.Length > 0 Then
-                                str_ValorBuscar = Numeros(0)
-                            End If
-                            str_ValorBuscar = str_ValorBuscar.Replace(",", "")
-                            str_ValorBuscar = str_ValorBuscar.Replace(".", "")
-                            str_ValorBuscar = str_ValorBuscar.Replace("$", "")
-                            str_ValorBuscar = str_CampoBuscar & " = " & str_ValorBuscar
+                            str_ValorBuscar = str_CampoBuscar & " = " & CDec(str_ValorBuscar).ToString(Globalization.CultureInfo.InvariantCulture)
                         Case "String"
                             str_ValorBuscar = str_CampoBuscar & " like '*" & str_ValorBuscar.Replace("'", "''") & "*'"
                         Case "DateTime"
@@ -135,6 +120,8 @@ Public Class FuncionesConObjetos
                                 Return "Debe Ingresar una Fecha Valida"
                             End If
                             str_ValorBuscar = str_CampoBuscar & " = '" & str_ValorBuscar & "'"
+                        Case Else
+                            str_ValorBuscar = str_CampoBuscar & " = '" & str_ValorBuscar.Replace("'", "''") & "'"
                     End Select
             End Select
             v_General.RowFilter = str_ValorBuscar
@@ -202,21 +189,11 @@ Public Class FuncionesConObjetos
             For i = 0 To ListaCamposBusqueda.Length - 1
                 TipoDato = ds_General.Tables(Datos).Columns(ListaCamposBusqueda(i).Trim).DataType.Name
                 Select Case TipoDato
-                    Case "Decimal", "Int32", "Double"
+                    Case "Decimal", "Int32", "Int16", "Int64", "Double", "Single"
                         ' A numeric column is skipped, not rejected, when the text is not numeric.
                         ' DateTime columns work the same way with IsDate.
                         If IsNumeric(str_ValorBuscar) Then
-                            Dim Numeros() As String = str_ValorBuscar.Split(".")
-                            If Numeros.Length > 0 Then
-                                ' This rewrites str_ValorBuscar itself, so String or DateTime
-                                ' fields listed after a numeric one use the rewritten text. For
-                                ' example, "12.5" becomes "12" for them.
-                                str_ValorBuscar = Numeros(0)
-                            End If
-                            str_ValorBuscar = str_ValorBuscar.Replace(",", "")
-                            str_ValorBuscar = str_ValorBuscar.Replace(".", "")
-                            str_ValorBuscar = str_ValorBuscar.Replace("$", "")
-                            Filtro = Filtro & Separador & ListaCamposBusqueda(i) & " = " & str_ValorBuscar
+                            Filtro = Filtro & Separador & ListaCamposBusqueda(i) & " = " & CDec(str_ValorBuscar).ToString(Globalization.CultureInfo.InvariantCulture)
                             Separador = " OR "
                         End If
 
@@ -230,7 +207,8 @@ Public Class FuncionesConObjetos
                         End If
                 End Select
             Next
-            ' If no field accepted the value, Filtro is still "" and every row is returned.
+            ' If no field accepted the value, no row matches.
+            If Filtro = "" And str_ValorBuscar <> "" Then Filtro = "1 = 0"
             v_General.RowFilter = Filtro
 
             For Each row As DataRowView In v_General

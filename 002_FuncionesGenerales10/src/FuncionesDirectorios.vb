@@ -12,8 +12,10 @@ Public Class FuncionesDirectorios
             largo_cadena = Ruta
             subcadenas = largo_cadena.Split("\")
             ' The path is built one segment at a time from the first segment, creating each
-            ' missing level. For example, "C:\A\B" checks "C:\A" and then "C:\A\B".
+            ' missing level. For example, "C:\A\B" checks "C:\A" and then "C:\A\B". A path with no
+            ' "\" is created as it is.
             largo_cadena = subcadenas(0)
+            If subcadenas.Length = 1 Then IO.Directory.CreateDirectory(largo_cadena)
             For l = 1 To subcadenas.Length - 1
                 largo_cadena = largo_cadena & "\" & subcadenas(l)
                 If Not IO.Directory.Exists(largo_cadena) Then 'Verificamos que exista la carpeta, si no existe, la creamos

@@ -2,6 +2,7 @@ Public Class Encriptacion
 
 
     Public pb_FGFormateo As New Formateo
+    Private Shared ReadOnly oGenerador As New System.Security.Cryptography.RNGCryptoServiceProvider
 
     Public Function Encripta_Basico(ByVal txt_Informacion As String, ByVal int_Accion As Integer) As String
         Dim i As Integer
@@ -17,7 +18,8 @@ Public Class Encriptacion
             Next
             Return txt_valor
         Catch ex As Exception
-            Return ex.Message
+            ' A character that has no shifted code reaches the caller as the exception.
+            Throw
         End Try
 
     End Function
@@ -152,8 +154,7 @@ Public Class Encriptacion
         '*encriptación, por lo mismo no deben ser considerados para desencriptar    *
         For Lugar = Len(Cadena1) - 3 To 1 Step -3
             If Lugar < 3 Then
-                DesEncripta = "123"
-                Exit For
+                Return "123"
             End If
             lAcumulado = Val(Mid(Cadena1, Lugar - 2, 3)) - lAcumuladoAux
             Cadena2 = Format(lAcumulado, "000") & Cadena2
@@ -282,11 +283,15 @@ Public Class Encriptacion
 
         Dim iNumeroCapicua As Integer
 
+        Dim aBytes(3) As Byte
+
         Do While True
-            Randomize()
-            iNumeroCapicua = Int((iValorFijo * Rnd()) + 1)
+            ' A value from 1 to iValorFijo, drawn by the cryptographic generator.
+            oGenerador.GetBytes(aBytes)
+            iNumeroCapicua = (BitConverter.ToUInt32(aBytes, 0) Mod iValorFijo) + 1
             If iNumeroCapicua < iNumeroMaximoPermitido Then Exit Do
-            If iNumeroCapicua <= 0 Then Exit Do
+            ' No value below a maximum of 1 or less exists, so 0 comes back.
+            If iNumeroMaximoPermitido <= 1 Then Return 0
         Loop
 
         Return iNumeroCapicua
@@ -695,8 +700,7 @@ Public Class EncriptacionURLWEB
         '*encriptación, por lo mismo no deben ser considerados para desencriptar    *
         For Lugar = Len(Cadena1) - 3 To 1 Step -3
             If Lugar < 3 Then
-                DesEncripta = "123"
-                Exit For
+                Return "123"
             End If
             lAcumulado = Val(Mid(Cadena1, Lugar - 2, 3)) - lAcumuladoAux
             Cadena2 = Format(lAcumulado, "000") & Cadena2

@@ -77,6 +77,8 @@ Public Class OperacionDataSet
             End If
             Return Ds_General
         Catch ex As Exception
+            ' A bad field name or value reaches the caller as the exception.
+            Throw
         End Try
     End Function
 
@@ -224,9 +226,9 @@ Public Class OperacionDataSet
                 For Each Dr In Dv_General
                     ' variable de valor
                     ' valor de actual
-                    str_valNuevo = Dr.Item(str_IdNomCampo)
+                    str_valNuevo = Dr.Item(str_IdNomCampo).ToString
                     ' si son diferentes agrega al data set lo contrario no hace nada
-                    If str_valIni <> str_valNuevo Then
+                    If str_valIni Is Nothing OrElse str_valIni <> str_valNuevo Then
                         ' coloca en la variable el valor actual, para eliminar los siguientes
                         str_valIni = str_valNuevo
                         ' Only the first row of each run of equal keys is kept. The result is a
@@ -307,9 +309,7 @@ Public Class OperacionDataSet
         myDataView = MyDataSet.Tables(objDato).DefaultView
         Dim strcampo As String = CampoAOrdenar
         ' The sort is built as field plus direction, e.g. "Fecha DESC" when OrdenarAscendente is
-        ' False.
-        myDataView.Sort = strcampo & " " & sort_order
-
+        ' False. With no field the view keeps the sort it has.
         If strcampo IsNot Nothing AndAlso strcampo.ToString() <> "" Then
             myDataView = MyDataSet.Tables(objDato).DefaultView
             myDataView.Sort = strcampo.ToString & " " & sort_order
@@ -345,7 +345,7 @@ Public Class OperacionDataSet
         For ifila = intIndice To intCantidadFilas
             ' The cell value is compared with the search text under late binding, so a number
             ' column matches text such as "15".
-            If ds_General.Tables(objDato).Rows(ifila).Item(Campo_En_DataSet) = Informacion_Busqueda Then
+            If Not ds_General.Tables(objDato).Rows(ifila).IsNull(Campo_En_DataSet) AndAlso ds_General.Tables(objDato).Rows(ifila).Item(Campo_En_DataSet) = Informacion_Busqueda Then
 
                 ' Rows.Remove takes the row out of the table outright instead of marking it
                 ' Deleted, so a later adapter update never sees this deletion.
@@ -389,14 +389,14 @@ Public Class OperacionDataSet
 
             Next
 
-            ' The table is added only after every entry parses, so an entry without "|" ends in
-            ' the Catch and the DataSet comes back with no tables.
+            ' The table is added only after every entry parses. An entry without "|" reaches the
+            ' caller as the exception.
             oDs_datos.Tables.Add(oDt_tabla)
 
             Return oDs_datos
 
         Catch ex As Exception
-            Return oDs_datos
+            Throw
         End Try
     End Function
     ' *******************************************************************************************************************
@@ -431,7 +431,7 @@ Public Class OperacionDataSet
             Return Ds_Datos
 
         Catch ex As Exception
-            Return Ds_Datos
+            Throw
         End Try
     End Function
 
@@ -473,7 +473,7 @@ Public Class OperacionDataSet
             Return Ds_datos
 
         Catch ex As Exception
-            Return Ds_datos
+            Throw
         End Try
     End Function
     ' *******************************************************************************************************************
@@ -511,7 +511,7 @@ Public Class OperacionDataSet
             Return Ds_Datos
 
         Catch ex As Exception
-            Return Ds_Datos
+            Throw
         End Try
     End Function
 

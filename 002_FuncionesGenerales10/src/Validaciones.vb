@@ -49,7 +49,7 @@ Public Class Validaciones
 
         For Posicion = 1 To ds_General.Tables(Num_tabla).Rows.Count
             str_Campo = ds_General.Tables(Num_tabla).Rows(Posicion - 1).Item(Campo_En_DataSet)
-            If str_Campo = Informacion_Busqueda Then
+            If Not IsDBNull(str_Campo) AndAlso str_Campo = Informacion_Busqueda Then
                 Return True
             End If
         Next
@@ -71,15 +71,16 @@ Public Class Validaciones
 
             For Posicion = 1 To ds_General.Tables(Num_tabla).Rows.Count
                 str_Campo = ds_General.Tables(Num_tabla).Rows(Posicion - 1).Item(CampoBusqueda_En_DataSet)
-                If str_Campo = Informacion_Busqueda Then
-                    Return ds_General.Tables(Num_tabla).Rows(Posicion - 1).Item(CampoInformacion_En_DataSet)
+                If Not IsDBNull(str_Campo) AndAlso str_Campo = Informacion_Busqueda Then
+                    ' A null field value comes back as "".
+                    Return ds_General.Tables(Num_tabla).Rows(Posicion - 1).Item(CampoInformacion_En_DataSet) & ""
                 End If
             Next
             ' "--" means no row matched.
             Return "--"
         Catch ex As Exception
-            ' Any failure returns the exception message in place of a field value.
-            Return ex.Message.ToString()
+            ' A missing table or column reaches the caller as the exception, not as a value.
+            Throw
         End Try
     End Function
 #End Region
@@ -182,7 +183,7 @@ Public Class Validaciones
                 If VCampos.VerificaExistenciaCampo(MyDataSet, "0", "DSCANCELADO") = False Then
                     ' A row with data but no cancel field is marked "1", which
                     ' Valida_Existencia_Errores reads as no error and answers "@".
-                    MyDataSet.Tables(0).Columns.Add("DsCancelado", GetType(System.String))
+                    If Not MyDataSet.Tables(0).Columns.Contains("DsCancelado") Then MyDataSet.Tables(0).Columns.Add("DsCancelado", GetType(System.String))
                     MyDataSet.Tables(0).Rows(0).Item("DsCancelado") = "1"
                 End If
             End If
@@ -196,7 +197,7 @@ Public Class Validaciones
             Else
                 ' An empty table gets the column but no row, so Valida_Existencia_Errores still
                 ' answers "-1".
-                MyDataSet.Tables(0).Columns.Add("DsCancelado", GetType(System.String))
+                If Not MyDataSet.Tables(0).Columns.Contains("DsCancelado") Then MyDataSet.Tables(0).Columns.Add("DsCancelado", GetType(System.String))
             End If
         End If
         Return MyDataSet
@@ -210,12 +211,12 @@ Public Class Validaciones
                 ' A missing DS_NUMSEC is set to "1", which
                 ' Funcion_Valida_Existencia_Errores_AUTONET maps to "1". DS_TEXTO is filled with
                 ' two spaces.
-                MyDataSet.Tables(0).Columns.Add("DS_NUMSEC", GetType(System.String))
+                If Not MyDataSet.Tables(0).Columns.Contains("DS_NUMSEC") Then MyDataSet.Tables(0).Columns.Add("DS_NUMSEC", GetType(System.String))
                 MyDataSet.Tables(0).Rows(0).Item("DS_NUMSEC") = "1"
             End If
 
             If VCampos.VerificaExistenciaCampo(MyDataSet, "0", "DS_TEXTO") = False Then
-                MyDataSet.Tables(0).Columns.Add("DS_TEXTO", GetType(System.String))
+                If Not MyDataSet.Tables(0).Columns.Contains("DS_TEXTO") Then MyDataSet.Tables(0).Columns.Add("DS_TEXTO", GetType(System.String))
                 MyDataSet.Tables(0).Rows(0).Item("DS_TEXTO") = "  "
             End If
         Else
@@ -224,7 +225,7 @@ Public Class Validaciones
             ElseIf MyDataSet.Tables.Count = 0 Then
                 Return CreaCampoError_AUTONET()
             Else
-                MyDataSet.Tables(0).Columns.Add("DS_NUMSEC", GetType(System.String))
+                If Not MyDataSet.Tables(0).Columns.Contains("DS_NUMSEC") Then MyDataSet.Tables(0).Columns.Add("DS_NUMSEC", GetType(System.String))
             End If
         End If
         Return MyDataSet
@@ -297,8 +298,8 @@ Public Class Validaciones
         Dim dt_Tabla As New DataTable
         Dim fila As DataRow
 
-        dt_Tabla.Columns.Add("DsCancelado", GetType(System.String))
-        dt_Tabla.Columns.Add("DsDescError", GetType(System.String))
+        dt_Tabla.Columns.Add("DS_NUMSEC", GetType(System.String))
+        dt_Tabla.Columns.Add("DS_TEXTO", GetType(System.String))
 
         ds_Errores.Tables.Add(dt_Tabla)
         Return ds_Errores
@@ -430,7 +431,7 @@ Public Class Validaciones
     ' Esta Funcion envia el Registro de Error en forma de mensaje (Si Hay error se pregunta por el Campo DSCANCELADO)
     Private Function Funcion_Valida_Existencia_Errores(ByVal Ds_Informacion As DataSet, ByVal int_NoTabla As Integer) As String
         If ExisteInfoEnDATASET(Ds_Informacion, int_NoTabla) = True Then
-            If VerificaExistenciaCampo(Ds_Informacion, "0", "DSCANCELADO") = True Then
+            If VerificaExistenciaCampo(Ds_Informacion, int_NoTabla, "DSCANCELADO") = True Then
                 ' Column lookup by name is case-insensitive in ADO.NET, so DSCANCELADO and
                 ' DSDESCERROR also read the DsCancelado and DsDescError columns built by
                 ' CreaDataSetError. Any value other than 1 counts as an error:
@@ -452,7 +453,7 @@ Public Class Validaciones
     ' Esta Funcion envia el Registro de Error en forma de codigo (Si Hay error se pregunta por el Campo DS_NUMSEC)
     Private Function Funcion_Valida_Existencia_Errores_AUTONET(ByVal Ds_Informacion As DataSet, ByVal int_NoTabla As Integer) As String
         If ExisteInfoEnDATASET(Ds_Informacion, int_NoTabla) = True Then
-            If VerificaExistenciaCampo(Ds_Informacion, "0", "DS_NUMSEC") = True Then
+            If VerificaExistenciaCampo(Ds_Informacion, int_NoTabla, "DS_NUMSEC") = True Then
                 ' DS_NUMSEC 0 gives "0", -1 gives "-1", and any other number gives "1". Val of
                 ' non-numeric text is 0, so "abc" gives "0". "-1" also covers a table with no rows
                 ' and a missing or empty field.
@@ -482,15 +483,15 @@ Public Class Validaciones
             Num_Tabla = str_Tabla
         End If
         ' Replaces every DBNull in the table in place and returns the same DataSet. Columns whose
-        ' type name is not listed, such as Int64 or Int16, keep their nulls.
+        ' type name is not listed, such as Int64 or Int16, keep their nulls. Byte takes 0.
         For Each Fila As DataRow In ds_General.Tables(Num_Tabla).Rows
             For Each Columna As DataColumn In ds_General.Tables(Num_Tabla).Columns
                 If Fila.IsNull(Columna.ColumnName) = True Then
                     Str_Campo = Columna.DataType.Name
                     Select Case Str_Campo
-                        Case "Decimal", "Int32", "Double", "Single", "Float"
+                        Case "Decimal", "Int32", "Double", "Single", "Float", "Byte"
                             Fila.Item(Columna.ColumnName) = 0
-                        Case "String", "Char", "nVarChar", "Memo", "Short", "Byte"
+                        Case "String", "Char", "nVarChar", "Memo", "Short"
                             Fila.Item(Columna.ColumnName) = " "
                         Case "DateTime"
                             ' Day and month are both 01, so this text gives the same date under
@@ -512,9 +513,9 @@ Public Class Validaciones
     Public Function Valida_Url(ByVal Cadena_a_Validar As String) As Boolean
         Dim valid As Boolean
 
-        ' The pattern is not anchored, so any text that contains an http or https address anywhere
-        ' returns True.
-        If System.Text.RegularExpressions.Regex.IsMatch(Cadena_a_Validar, "http(s)?://([\w-]+\.)+[\w-]+(/[\w- ./?%&=]*)?") Then
+        ' The pattern is anchored, so the whole text must be the address; what follows the path
+        ' may hold no white space.
+        If System.Text.RegularExpressions.Regex.IsMatch(Cadena_a_Validar, "^http(s)?://([\w-]+\.)+[\w-]+(/[\w- ./?%&=]*)?\S*$") Then
             valid = True
         Else
             valid = False
@@ -638,9 +639,8 @@ Public Class Validaciones
             End Try
 
             If PermitirIgualdad = False Then
-                ' Equality is tested on the input text, not on the parsed dates, so "1/2/2020" and
-                ' "01/02/2020" count as different.
-                If sFechaIni = sFechaFin Then
+                ' Equality is tested on the parsed dates, so "1/2/2020" and "01/02/2020" are equal.
+                If dFechaIni = dFechaFin Then
                     Val_Fechas(0) = "-3"
                     Val_Fechas(1) = "Fecha iguales "
                     Return Val_Fechas

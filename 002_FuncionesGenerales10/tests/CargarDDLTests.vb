@@ -12,16 +12,18 @@ Public Class CargarDDLTests
     Public Sub V6_MinutosYHoras()
         c.LlenarDDL_Minuto(ddl, True, True, "--Minuto--")
         Assert.Equal(61, ddl.Items.Count)
-        Assert.Equal({"--Minuto--=0", "01 Minutos=01 Minutos"}, Textos().Take(2))
-        Assert.Equal("60 Minutos", ddl.Items(60).Value)
+        Assert.Equal({"--Minuto--=0", "00 Minutos=00 Minutos"}, Textos().Take(2))
+        Assert.Equal("59 Minutos", ddl.Items(60).Value)
 
         c.LlenarDDL_Horas(ddl, False, True, True, False, "")
-        Assert.Equal(46, ddl.Items.Count)
-        Assert.Contains("12:00 AM=1200", Textos())
-        Assert.Equal({"02:00 PM=1400", "02:30 PM=1430"}, Textos().Skip(26).Take(2))
+        Assert.Equal(48, ddl.Items.Count)
+        Assert.Equal({"12:00 AM=0000", "12:30 AM=0030"}, Textos().Take(2))
+        Assert.Equal({"12:00 PM=1200", "12:30 PM=1230"}, Textos().Skip(24).Take(2))
+        Assert.Equal({"02:00 PM=1400", "02:30 PM=1430"}, Textos().Skip(28).Take(2))
 
         c.LlenarDDL_Horas(ddl, True, False, True, True, False, "")
-        Assert.Equal(23, ddl.Items.Count)
+        Assert.Equal(24, ddl.Items.Count)
+        Assert.Equal("00:00 Horas=0000", Textos().First())
         Assert.Equal("23:00 Horas=2300", Textos().Last())
 
         c.Llenar_Horas(ddl, False, False, False, False, True, "--Hora--")
@@ -33,8 +35,8 @@ Public Class CargarDDLTests
     Public Sub V6_DiasMesesYAnios()
         c.LlenarDDL_Dia_Actual(ddl, False, 2, 2024, False, "")
         Assert.Equal("29=29", Textos().Last())
-        c.LlenarDDL_Dia_Actual(ddl, True, 12, 2024, False, "")
-        Assert.Equal(32 - Now.Day, ddl.Items.Count)
+        c.LlenarDDL_Dia_Actual(ddl, True, Now.Month, Now.Year, False, "")
+        Assert.Equal(Date.DaysInMonth(Now.Year, Now.Month) + 1 - Now.Day, ddl.Items.Count)
         c.LlenarDDL_Dia(ddl, True, "--Dia--")
         Assert.Equal(32, ddl.Items.Count)
 
@@ -69,6 +71,11 @@ Public Class CargarDDLTests
         c.Llenar_Info_De_DataSet(ddl, Estados(), "0", "Id", "Nombre", False, False, False, "", "3")
         Assert.Equal({"Jalisco=1", "Aguascalientes=2", "Colima=3"}, Textos())
         Assert.Equal("3", ddl.SelectedValue)
+        ' With no prompt and no value to select, nothing is selected, so the same list fills again.
+        ddl = New DropDownList
+        c.Llenar_Info_De_DataSet(ddl, Estados(), "0", "Id", "Nombre", False, False, False, "", "")
+        c.Llenar_Info_De_DataSet(ddl, Estados(), "0", "Id", "Nombre", False, False, False, "", "")
+        Assert.Equal({"Jalisco=1", "Aguascalientes=2", "Colima=3"}, Textos())
 
         ddl = New DropDownList
         c.Llenar_Info_De_DataSet(ddl, Estados(), "Estados", "Clave", "Nombre", True, False, True, "--", "")

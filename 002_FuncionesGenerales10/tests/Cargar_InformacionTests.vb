@@ -11,11 +11,13 @@ Public Class Cargar_InformacionTests
     Public Sub V8_ListasDeFechaYHoraComoDataSet()
         Dim minutos = Filas(c.Llenar_Minuto(True, False, "--Minuto--"))
         Assert.Equal(61, minutos.Length)
-        Assert.Equal({"0=--Minuto--", "01=01"}, minutos.Take(2))
+        Assert.Equal({"0=--Minuto--", "00=00"}, minutos.Take(2))
+        Assert.Equal("59=59", minutos.Last())
 
         Dim horas = Filas(c.Llenar_Horas(False, True, True, False, ""))
         Assert.Equal(46, horas.Length)
         Assert.Equal({"1500=03:00 PM", "1530=03:30 PM"}, horas.Skip(28).Take(2))
+        Assert.Equal({"1130=11:30 AM", "1200=12:00 PM"}, horas.Skip(21).Take(2))
         Assert.Equal(23, Filas(c.Llenar_Horas(True, False, True, False, False, "")).Length)
         Assert.Equal(12, Filas(c.Llenar_Horas(False, False, False, False, "")).Length)
 

@@ -30,6 +30,14 @@ Public Class EncriptacionTests
         Assert.Matches("^[A-Za-z0-9]{8}$", e.F_GenerarContrasena(sBase, 8, True))
         Assert.Matches("^[A-Z0-9]{10}$", e.F_GenerarContrasena(sBase, 10, False))
         Assert.Equal("", e.F_GenerarContrasena("", 8, True))
+
+        ' A one-letter base often cleans down to one character; each call must still end.
+        Dim cortas = Threading.Tasks.Task.Run(Sub()
+                                                  For i = 1 To 300
+                                                      e.F_GenerarContrasena("x", 8, True)
+                                                  Next
+                                              End Sub)
+        Assert.True(cortas.Wait(20000))
     End Sub
 
     <Fact>

@@ -49,6 +49,7 @@ Public Class FormateoTests
         Assert.Equal("3.00", f.Redondea_Cantidad("2.995", 2))
         Assert.Equal("7.00", f.Redondea_Cantidad("7", 2))
         Assert.Equal("1.500", f.Redondea_Cantidad("1.5", 3))
+        Assert.Equal("3", f.Redondea_Cantidad("2.7", 0))
     End Sub
 
     <Fact>

@@ -15,12 +15,15 @@ Public Class OperacionDataSetTests
         Assert.Equal(GetType(Integer), ds.Tables(0).Columns("Id").DataType)
         Assert.Equal("7,8", Columna(ds.Tables(0).Rows, "Id"))
         Assert.Equal("Ana,Luis", Columna(ds.Tables(0).Rows, "Nombre"))
-        Assert.Equal(0, o.Crear_DataSet_Arreglo({"Id|I", "Nombre"}).Tables.Count)
+        Assert.ThrowsAny(Of Exception)(Function() o.Crear_DataSet_Arreglo({"Id|I", "Nombre"}))
+        Assert.ThrowsAny(Of Exception)(Function() o.LlenaInfo_DataSet_Arreglo(ds, {"Id|9"}))
+        Assert.ThrowsAny(Of Exception)(Function() o.Crear_DataSet_String("Id|I¬Nombre"))
 
         ds = o.Crear_DataSet_String("Id|I¬Nombre|S")
         o.LlenaInfo_DataSet_String(ds, "Id|3|I¬Nombre|Eva|S")
         o.LlenaInfo_DataSet_String(ds, "Id|4|I¬Nombre|Noe|S")
         Assert.Equal("Eva,Noe", Columna(ds.Tables(0).Rows, "Nombre"))
+        Assert.ThrowsAny(Of Exception)(Function() o.LlenaInfo_DataSet_String(ds, "Id|5"))
         Assert.Equal(0, o.LimpiarDataSet(ds, 0).Tables(0).Rows.Count)
     End Sub
 
@@ -28,6 +31,7 @@ Public Class OperacionDataSetTests
     Public Sub V10_CambiaDataSets()
         Dim ds = o.ImportarSeleccionadosDeDataSet(Estados(), "Estados", "True", "Sel")
         Assert.Equal("Aguascalientes", Columna(ds.Tables(0).Rows, "Nombre"))
+        Assert.ThrowsAny(Of Exception)(Function() o.ImportarSeleccionadosDeDataSet(Estados(), "Estados", "True", "Marca"))
 
         ds = Estados()
         ds.Tables(0).Rows.Add(1, "Jalisco otra vez", True)
@@ -40,6 +44,13 @@ Public Class OperacionDataSetTests
 
         o.EliminarElementoEnDataSet(ds, "Estados", "Id", "1")
         Assert.Equal("2,3,1", Columna(ds.Tables(0).Rows, "Id"))
+
+        ' A null key is one more value, whether kept or passed over.
+        ds = Estados()
+        ds.Tables(0).Rows(0)("Nombre") = DBNull.Value
+        Assert.Equal(3, o.FiltradoNoRepetidosEnDataSet(ds, "0", "Nombre").Tables(0).Rows.Count)
+        o.EliminarElementoEnDataSet(ds, "0", "Nombre", "Colima")
+        Assert.Equal("1,2", Columna(ds.Tables(0).Rows, "Id"))
     End Sub
 
     <Fact>

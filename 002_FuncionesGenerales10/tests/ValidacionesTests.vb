@@ -33,6 +33,11 @@ Public Class ValidacionesTests
         Assert.Equal("--", v.RetornaValorEnDataSet(ds, "0", "Nombre", "Sonora", "Id"))
         Assert.True(v.VerificaExistenciaCampo(ds, "Estados", "Nombre"))
         Assert.False(v.VerificaExistenciaCampo(ds, "0", "Clave"))
+        Assert.ThrowsAny(Of Exception)(Function() v.RetornaValorEnDataSet(ds, "0", "Nombre", "Colima", "Clave"))
+
+        ds.Tables(0).Rows(0)("Nombre") = DBNull.Value
+        Assert.True(v.ExisteElementoEnDataSet(ds, "0", "Nombre", "Colima"))
+        Assert.Equal("3", v.RetornaValorEnDataSet(ds, "0", "Nombre", "Colima", "Id"))
     End Sub
 
     <Fact>
@@ -58,6 +63,28 @@ Public Class ValidacionesTests
     End Sub
 
     <Fact>
+    Public Sub V12_DataSetsDeErrorConSusCamposOEnOtraTabla()
+        ' The error field is already there, empty or in a table with no rows.
+        Dim ds = Estados()
+        ds.Tables(0).Columns.Add("DsCancelado", GetType(String))
+        ds.Tables(0).Columns.Add("DS_NUMSEC", GetType(String))
+        ds.Tables(0).Columns.Add("DS_TEXTO", GetType(String))
+        Assert.Equal("@", v.Valida_Existencia_Errores(v.VerificaExistenciaCampoError(ds), 0))
+        Assert.Equal("1", v.Valida_Existencia_Errores(v.VerificaExistenciaCampoError(ds, True), 0, True))
+        ds.Tables(0).Rows.Clear()
+        Assert.Equal("-1", v.Valida_Existencia_Errores(v.VerificaExistenciaCampoError(ds), 0))
+        Assert.Equal("-1", v.Valida_Existencia_Errores(v.VerificaExistenciaCampoError(ds, True), 0, True))
+
+        ' The error table is the second one.
+        ds = Estados()
+        ds.Tables.Add(v.CreaDataSetError("0", "Sin saldo").Tables(0).Copy())
+        Assert.Equal("ERROR: Sin saldo", v.Valida_Existencia_Errores(ds, 1))
+        ds = Estados()
+        ds.Tables.Add(v.CreaDataSetError("0", "x", True).Tables(0).Copy())
+        Assert.Equal("0", v.Valida_Existencia_Errores(ds, 1, True))
+    End Sub
+
+    <Fact>
     Public Sub V12_EliminaNulos()
         Dim ds As New DataSet
         Dim dt = ds.Tables.Add("Nulos")
@@ -66,13 +93,15 @@ Public Class ValidacionesTests
         dt.Columns.Add("Fecha", GetType(Date))
         dt.Columns.Add("Bandera", GetType(Boolean))
         dt.Columns.Add("Largo", GetType(Long))
-        dt.Rows.Add(DBNull.Value, DBNull.Value, DBNull.Value, DBNull.Value, DBNull.Value)
+        dt.Columns.Add("Octeto", GetType(Byte))
+        dt.Rows.Add(DBNull.Value, DBNull.Value, DBNull.Value, DBNull.Value, DBNull.Value, DBNull.Value)
         Dim fila = v.Eliminar_Nulos_En_Dataset(ds, "Nulos").Tables(0).Rows(0)
         Assert.Equal(0, fila("Entero"))
         Assert.Equal(" ", fila("Texto"))
         Assert.Equal(New Date(1900, 1, 1), fila("Fecha"))
         Assert.Equal(False, fila("Bandera"))
         Assert.True(fila.IsNull("Largo"))
+        Assert.Equal(CByte(0), fila("Octeto"))
     End Sub
 
     <Fact>
@@ -92,7 +121,7 @@ Public Class ValidacionesTests
     Public Sub V13_ValidaTexto()
         Assert.True(v.Valida_Email("ana.lopez@correo.com.mx"))
         Assert.False(v.Valida_Email("ana@correo"))
-        Assert.True(v.Valida_Url("visite https://www.sitio.mx/ruta?x=1"))
+        Assert.True(v.Valida_Url("https://www.sitio.mx/ruta?x=1"))
         Assert.False(v.Valida_Url("www.sitio.mx"))
         Assert.True(v.Valida_CaracteresEspeciales("PeñaÁlvarez1"))
         Assert.False(v.Valida_CaracteresEspeciales("Peña Álvarez"))

@@ -43,9 +43,8 @@ namespace Business.General
                 File.Delete(Str_ruta);
 
 
-            var stream = new FileStream(Str_ruta, FileMode.Create, FileAccess.Write);
-            stream.Write(Doc, 0, Doc.Length);
-            stream.Close();
+            using (var stream = new FileStream(Str_ruta, FileMode.Create, FileAccess.Write))
+                stream.Write(Doc, 0, Doc.Length);
 
             return "1";
         }
