@@ -2,7 +2,7 @@ using System;
 using MySqlConnector;
 using Xunit;
 
-// B5 changes the working directory, which the whole process shares.
+// The applicant test changes the working directory, which the whole process shares.
 [assembly: CollectionBehavior(DisableTestParallelization = true)]
 
 namespace Business.Tests

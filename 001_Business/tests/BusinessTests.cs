@@ -13,7 +13,7 @@ namespace Business.Tests
     public class BusinessTests
     {
         [Fact]
-        public void B1_PromocionAgregadaVuelveConUrlCompleta()
+        public void PromocionAgregadaVuelveConUrlCompleta()
         {
             var negocio = new BusinessTBL_PROMOCIONES_DEL_MES();
             var img = BaseDatos.Unico("promo") + ".jpg";
@@ -30,7 +30,7 @@ namespace Business.Tests
         }
 
         [Fact]
-        public void B2_BeneficioAgregadoSeLista()
+        public void BeneficioAgregadoSeLista()
         {
             var negocio = new BusinessTBL_VENTAJAS_BENEFICIOS();
             var ficha = new Random().Next(100000, int.MaxValue);
@@ -44,7 +44,7 @@ namespace Business.Tests
         }
 
         [Fact]
-        public void B3_MarcasDelSitioSoloLasDelStatus()
+        public void MarcasDelSitioSoloLasDelStatus()
         {
             var activa = BaseDatos.Unico("Marca");
             var inactiva = BaseDatos.Unico("Marca");
@@ -64,7 +64,7 @@ namespace Business.Tests
         }
 
         [Fact]
-        public void B4_ConsultaMapeadaAlTipoDelLlamador()
+        public void ConsultaMapeadaAlTipoDelLlamador()
         {
             var desc = BaseDatos.Unico("Bic");
             var id = BaseDatos.Inserta("INSERT INTO MarcasSitio (DescMarcaLocal, Status) VALUES (@p0, 1)", desc);
@@ -76,10 +76,10 @@ namespace Business.Tests
         }
 
         [Fact]
-        public void B5_ProspectoGuardaElCvYLuegoLaFila()
+        public void ProspectoGuardaElCvYLuegoLaFila()
         {
             var anterior = Directory.GetCurrentDirectory();
-            var temporal = Path.Combine(Path.GetTempPath(), BaseDatos.Unico("b5"));
+            var temporal = Path.Combine(Path.GetTempPath(), BaseDatos.Unico("prospecto"));
             Directory.CreateDirectory(temporal);
             try
             {
@@ -109,7 +109,7 @@ namespace Business.Tests
         }
 
         [Fact]
-        public void B6_ImagenesDelHomeAgregarCambiarYDesactivar()
+        public void ImagenesDelHomeAgregarCambiarYDesactivar()
         {
             var negocio = new BusinessTBL_IMAGES_HOME();
             var img = BaseDatos.Unico("home") + ".png";
@@ -128,7 +128,7 @@ namespace Business.Tests
         }
 
         [Fact]
-        public void B7_LegalesConLaDescripcionDelProducto()
+        public void LegalesConLaDescripcionDelProducto()
         {
             var desc = BaseDatos.Unico("Producto");
             var producto = BaseDatos.Inserta("INSERT INTO TBL_CATALOGO_DET (CD_DESCRIPCION) VALUES (@p0)", desc);
@@ -140,7 +140,7 @@ namespace Business.Tests
         }
 
         [Fact]
-        public void B8_PreguntasFrecuentes()
+        public void PreguntasFrecuentes()
         {
             var pregunta = BaseDatos.Unico("¿Pregunta?");
             var id = BaseDatos.Inserta("INSERT INTO TBL_PREGUNTAS_FRECUENTES (ID_FICHA_HISTORICA, PREGUNTA, STATUS) VALUES (9, @p0, 1)", pregunta);
@@ -150,7 +150,7 @@ namespace Business.Tests
         }
 
         [Fact]
-        public void B9_SucursalesEstadosYZonasConSucursal()
+        public void SucursalesEstadosYZonasConSucursal()
         {
             var conSucursal = BaseDatos.Inserta("INSERT INTO Tbl_Estados (E_NOMBRE) VALUES (@p0)", BaseDatos.Unico("Edo"));
             var sinSucursal = BaseDatos.Inserta("INSERT INTO Tbl_Estados (E_NOMBRE) VALUES (@p0)", BaseDatos.Unico("Edo"));
@@ -175,7 +175,7 @@ namespace Business.Tests
         }
 
         [Fact]
-        public void B10_VacantesAbiertasYDetalle()
+        public void VacantesAbiertasYDetalle()
         {
             const string alta = "INSERT INTO Vacantes (idempresa, Sts, FechaReg, Puesto, DescPuesto, ZonaTrabajo) VALUES (6, @p0, '20240301', @p1, 'Atiende clientes', 'Centro')";
             var puesto = BaseDatos.Unico("Cajero");

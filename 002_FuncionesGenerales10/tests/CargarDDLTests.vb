@@ -9,7 +9,7 @@ Public Class CargarDDLTests
     End Function
 
     <Fact>
-    Public Sub V6_MinutosYHoras()
+    Public Sub MinutosYHoras()
         c.LlenarDDL_Minuto(ddl, True, True, "--Minuto--")
         Assert.Equal(61, ddl.Items.Count)
         Assert.Equal({"--Minuto--=0", "00 Minutos=00 Minutos"}, Textos().Take(2))
@@ -32,7 +32,7 @@ Public Class CargarDDLTests
     End Sub
 
     <Fact>
-    Public Sub V6_DiasMesesYAnios()
+    Public Sub DiasMesesYAnios()
         c.LlenarDDL_Dia_Actual(ddl, False, 2, 2024, False, "")
         Assert.Equal("29=29", Textos().Last())
         c.LlenarDDL_Dia_Actual(ddl, True, Now.Month, Now.Year, False, "")
@@ -61,7 +61,7 @@ Public Class CargarDDLTests
     End Sub
 
     <Fact>
-    Public Sub V7_LlenaDesdeDataSetPorNombreEIndice()
+    Public Sub LlenaDesdeDataSetPorNombreEIndice()
         c.Llenar_Info_De_DataSet(ddl, Estados(), "Estados", "Id", "Nombre", True, True, True, "--Seleccione--", "")
         Assert.Equal({"Aguascalientes=2", "Colima=3", "Jalisco=1", "--Seleccione--=0"}, Textos())
         Assert.Equal("0", ddl.SelectedValue)
@@ -83,7 +83,7 @@ Public Class CargarDDLTests
     End Sub
 
     <Fact>
-    Public Sub V7_LlenaParaBuscarConLasColumnasDeLaRejilla()
+    Public Sub LlenaParaBuscarConLasColumnasDeLaRejilla()
         Dim gv = Rejilla(Estados().Tables(0), False)
         gv.Columns.Add(New BoundField With {.DataField = "Sel", .HeaderText = "Oculta", .SortExpression = "Sel", .Visible = False})
         gv.Columns.Add(New BoundField With {.DataField = "Sel", .HeaderText = "Sin orden"})

@@ -8,7 +8,7 @@ Public Class Cargar_InformacionTests
     End Function
 
     <Fact>
-    Public Sub V8_ListasDeFechaYHoraComoDataSet()
+    Public Sub ListasDeFechaYHoraComoDataSet()
         Dim minutos = Filas(c.Llenar_Minuto(True, False, "--Minuto--"))
         Assert.Equal(61, minutos.Length)
         Assert.Equal({"0=--Minuto--", "00=00"}, minutos.Take(2))

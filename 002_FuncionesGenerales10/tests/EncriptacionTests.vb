@@ -4,7 +4,7 @@ Public Class EncriptacionTests
     Private ReadOnly e As New Encriptacion
 
     <Fact>
-    Public Sub V1_EncriptaYDesencripta()
+    Public Sub EncriptaYDesencripta()
         Dim texto = "Hola Mundo, año 2024"
         Dim basico = e.Encripta_Basico(texto, 1)
         Assert.NotEqual(texto, basico)
@@ -25,7 +25,7 @@ Public Class EncriptacionTests
     End Sub
 
     <Fact>
-    Public Sub V2_GeneraContrasenaDeLetrasYDigitos()
+    Public Sub GeneraContrasenaDeLetrasYDigitos()
         Dim sBase = "Contraseña base del usuario 2024"
         Assert.Matches("^[A-Za-z0-9]{8}$", e.F_GenerarContrasena(sBase, 8, True))
         Assert.Matches("^[A-Z0-9]{10}$", e.F_GenerarContrasena(sBase, 10, False))
@@ -41,7 +41,7 @@ Public Class EncriptacionTests
     End Sub
 
     <Fact>
-    Public Sub V3_CadenaDeParametrosSegura()
+    Public Sub CadenaDeParametrosSegura()
         Dim cadena = e.Genera_Cadena_Parametros_FormaSegura("id=15&nombre=Ana")
         Assert.Equal("1|id=15&nombre=Ana", e.Verifica_Cadena_Parametros_FormaSegura(cadena))
         Assert.Equal("1|Ana", e.Obtener_Informacion_de_Cadena_Parametros(cadena, "nombre"))

@@ -4,7 +4,7 @@ Public Class FormateoTests
     Private ReadOnly f As New Formateo
 
     <Fact>
-    Public Sub V14_FormatoHora()
+    Public Sub FormatoHora()
         Assert.Equal("02:30 PM", f.FormatoHora("1430", False, True, True, 1))
         Assert.Equal("14:30:05", f.FormatoHora("143005", True))
         Assert.Equal("09:30 A.M.", f.FormatoHora("0930", False, True, True, 2))
@@ -13,7 +13,7 @@ Public Class FormateoTests
     End Sub
 
     <Fact>
-    Public Sub V14_FormatoFecha()
+    Public Sub FormatoFecha()
         Assert.Equal("a los veinticinco días de Diciembre de dos mil veinte", f.FormatoFecha("20201225", 5))
         Assert.Equal("a los uno días de Enero de mil novecientos noventa y nueve", f.FormatoFecha("19990101", 5))
         Assert.Equal("a los dieciséis días de Marzo de dos mil ciento quince", f.FormatoFecha("21150316", 5))
@@ -29,7 +29,7 @@ Public Class FormateoTests
     End Sub
 
     <Fact>
-    Public Sub V15_FormatoDeNumeros()
+    Public Sub FormatoDeNumeros()
         Assert.Equal("1,234,567.50 %", f.FormatoPorcentaje("1234567.5", True, 2))
         Assert.Equal("-1,234,567.89 %", f.FormatoPorcentaje("-1234567.891", True, 2))
         Assert.Equal("-123,456 %", f.FormatoPorcentaje("-123456", False, 2))
@@ -42,7 +42,7 @@ Public Class FormateoTests
     End Sub
 
     <Fact>
-    Public Sub V15_RedondeaConAcarreo()
+    Public Sub RedondeaConAcarreo()
         Assert.Equal("2.35", f.Redondea_Cantidad("2.345", 2))
         Assert.Equal("2.34", f.Redondea_Cantidad("2.344", 2))
         Assert.Equal("2.01", f.Redondea_Cantidad("2.005", 2))
@@ -53,7 +53,7 @@ Public Class FormateoTests
     End Sub
 
     <Fact>
-    Public Sub V16_FormatoDeTexto()
+    Public Sub FormatoDeTexto()
         Assert.Equal("A-UNO-B", f.Cadena_to_Deletreo("a1-b"))
         Assert.Equal("Juan Pérez López", f.Cadena_a_FormatoTitulo("JUAN pérez lópez"))
         Assert.Equal("007", f.Rellena_Cadena("7", 3, False, "0", True))
@@ -67,7 +67,7 @@ Public Class FormateoTests
     End Sub
 
     <Fact>
-    Public Sub V16_BuscaYCortaTexto()
+    Public Sub BuscaYCortaTexto()
         Assert.Equal("hola...", f.ObtieneResumen("hola mundo cruel", 8))
         Assert.Equal("hola", f.ObtieneResumen("hola", 8))
         Assert.Equal({"1|uno", "2| dos", "3| tres"}, f.ObtenerSubCadena("uno dos tres", 5, True, True))

@@ -2,7 +2,7 @@ Public Class FuncionesArchivosTests
     Inherits PruebaBase
 
     <Fact>
-    Public Sub V4_EnviaTextoLog_TresFormas()
+    Public Sub EnviaTextoLog_TresFormas()
         EnCarpetaTemporal(
             Sub(temporal)
                 Dim log As New FuncionesArchivosLog
@@ -25,7 +25,7 @@ Public Class FuncionesArchivosTests
     End Sub
 
     <Fact>
-    Public Sub V5_VerificarCarpetasCreaCadaNivel()
+    Public Sub VerificarCarpetasCreaCadaNivel()
         EnCarpetaTemporal(
             Sub(temporal)
                 Dim d As New FuncionesDirectorios

@@ -4,7 +4,7 @@ Public Class FuncionesConObjetosTests
     Private ReadOnly f As New FuncionesConObjetos
 
     <Fact>
-    Public Sub V9_BuscaEnRejillaPorNombreEIndice()
+    Public Sub BuscaEnRejillaPorNombreEIndice()
         Dim ds = Estados()
         ds.Tables(0).Columns.Add("Precio", GetType(Decimal))
         ds.Tables(0).Rows(1)("Precio") = 1234.56D
@@ -21,7 +21,7 @@ Public Class FuncionesConObjetosTests
     End Sub
 
     <Fact>
-    Public Sub V9_BuscaEnDataSet()
+    Public Sub BuscaEnDataSet()
         Dim resultado As DataSet = f.BuscarInformacionDataSet(Estados(), "Estados", "lim", "Nombre")
         Assert.Equal("Colima", resultado.Tables(0).Rows.Cast(Of DataRow).Single()("Nombre"))
         resultado = f.BuscarInformacionDataSet(Estados(), "0", "--", "--Todos--")
@@ -39,7 +39,7 @@ Public Class FuncionesConObjetosTests
     End Sub
 
     <Fact>
-    Public Sub V9_BuscaEnLaSegundaTabla()
+    Public Sub BuscaEnLaSegundaTabla()
         Dim resultado As DataSet = f.BuscarInformacionDataSet(EstadosEnSegundaTabla(), "1", "lim", "Nombre")
         Assert.Equal("Colima", resultado.Tables(0).Rows.Cast(Of DataRow).Single()("Nombre"))
         resultado = f.BuscarInformacionDataSet_Campos(EstadosEnSegundaTabla(), "Estados", "ja", "Nombre", False)

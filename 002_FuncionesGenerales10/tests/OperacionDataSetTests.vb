@@ -8,7 +8,7 @@ Public Class OperacionDataSetTests
     End Function
 
     <Fact>
-    Public Sub V10_CreaYLlenaDataSets()
+    Public Sub CreaYLlenaDataSets()
         Dim ds = o.Crear_DataSet_Arreglo({"Id|I", "Nombre|S"})
         o.LlenaInfo_DataSet_Arreglo(ds, {"Id|7abc|I", "Nombre|Ana|S"})
         o.LlenaInfo_DataSet_Arreglo(ds, {"Id|8|I", "Nombre|Luis|s"})
@@ -28,7 +28,7 @@ Public Class OperacionDataSetTests
     End Sub
 
     <Fact>
-    Public Sub V10_CambiaDataSets()
+    Public Sub CambiaDataSets()
         Dim ds = o.ImportarSeleccionadosDeDataSet(Estados(), "Estados", "True", "Sel")
         Assert.Equal("Aguascalientes", Columna(ds.Tables(0).Rows, "Nombre"))
         Assert.ThrowsAny(Of Exception)(Function() o.ImportarSeleccionadosDeDataSet(Estados(), "Estados", "True", "Marca"))
@@ -54,7 +54,7 @@ Public Class OperacionDataSetTests
     End Sub
 
     <Fact>
-    Public Sub V11_MarcaSeleccionesEntreRejillaYDataSet()
+    Public Sub MarcaSeleccionesEntreRejillaYDataSet()
         Dim ds = Estados()
         Dim gv = Rejilla(ds.Tables(0), False)
         Marca(gv.Rows(0)).Checked = True

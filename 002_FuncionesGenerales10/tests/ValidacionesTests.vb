@@ -4,7 +4,7 @@ Public Class ValidacionesTests
     Private ReadOnly v As New Validaciones
 
     <Fact>
-    Public Sub V11_VerificaSeleccionEnRejilla()
+    Public Sub VerificaSeleccionEnRejilla()
         Dim gv = Rejilla(Estados().Tables(0), False)
         Assert.False(v.VerificarSeleccionEnDATAGRID(gv, 1, 1))
         Assert.Equal(0, v.VerificarSeleccionEnDATAGRID_Varios(gv, 1, 1, True))
@@ -21,7 +21,7 @@ Public Class ValidacionesTests
     End Sub
 
     <Fact>
-    Public Sub V12_RevisaContenidoDeDataSets()
+    Public Sub RevisaContenidoDeDataSets()
         Dim ds = Estados()
         Assert.True(v.ExisteInfoEnDATASET(ds, 0))
         Assert.True(v.ExisteInfoEnDATASET(ds, "Estados"))
@@ -41,14 +41,14 @@ Public Class ValidacionesTests
     End Sub
 
     <Fact>
-    Public Sub V12_LeeLaSegundaTabla()
+    Public Sub LeeLaSegundaTabla()
         Dim ds = EstadosEnSegundaTabla()
         Assert.True(v.ExisteElementoEnDataSet(ds, "Estados", "Nombre", "Colima"))
         Assert.Equal("3", v.RetornaValorEnDataSet(ds, "1", "Nombre", "Colima", "Id"))
     End Sub
 
     <Fact>
-    Public Sub V12_DataSetsDeError()
+    Public Sub DataSetsDeError()
         Assert.Equal("ERROR: Sin saldo", v.Valida_Existencia_Errores(v.CreaDataSetError("0", "Sin saldo"), 0))
         Assert.Equal("@", v.Valida_Existencia_Errores(v.CreaDataSetError("1", "Sin saldo", False), 0, False))
         Assert.Equal("@", v.Valida_Existencia_Errores(v.VerificaExistenciaCampoError(Estados()), 0))
@@ -63,7 +63,7 @@ Public Class ValidacionesTests
     End Sub
 
     <Fact>
-    Public Sub V12_DataSetsDeErrorConSusCamposOEnOtraTabla()
+    Public Sub DataSetsDeErrorConSusCamposOEnOtraTabla()
         ' The error field is already there, empty or in a table with no rows.
         Dim ds = Estados()
         ds.Tables(0).Columns.Add("DsCancelado", GetType(String))
@@ -85,7 +85,7 @@ Public Class ValidacionesTests
     End Sub
 
     <Fact>
-    Public Sub V12_EliminaNulos()
+    Public Sub EliminaNulos()
         Dim ds As New DataSet
         Dim dt = ds.Tables.Add("Nulos")
         dt.Columns.Add("Entero", GetType(Integer))
@@ -105,7 +105,7 @@ Public Class ValidacionesTests
     End Sub
 
     <Fact>
-    Public Sub V13_ValidaCantidadEnSuOrden()
+    Public Sub ValidaCantidadEnSuOrden()
         Assert.Equal({"1", "--"}, v.ValidaCantidad("12", True, True, True).Take(2))
         Assert.Equal({"-1", "Debe Existir Cantidad"}, v.ValidaCantidad("", True, True, True).Take(2))
         Assert.Equal("Cantidad Invalida", v.ValidaCantidad("", True, True, True, False)(1))
@@ -118,7 +118,7 @@ Public Class ValidacionesTests
     End Sub
 
     <Fact>
-    Public Sub V13_ValidaTexto()
+    Public Sub ValidaTexto()
         Assert.True(v.Valida_Email("ana.lopez@correo.com.mx"))
         Assert.False(v.Valida_Email("ana@correo"))
         Assert.True(v.Valida_Url("https://www.sitio.mx/ruta?x=1"))
@@ -133,7 +133,7 @@ Public Class ValidacionesTests
     End Sub
 
     <Fact>
-    Public Sub V13_ValidaFechasDiaPrimero()
+    Public Sub ValidaFechasDiaPrimero()
         Assert.True(v.ValidaFecha("13", "02", "2020"))
         Assert.False(v.ValidaFecha("30", "02", "2020"))
         Assert.False(v.ValidaFecha("", "02", "2020"))
