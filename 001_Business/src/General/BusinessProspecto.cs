@@ -13,16 +13,15 @@ namespace Business.General
     {
         public string F_SET_INSERT_Prospecto(ProspectoEntidad pBusqueda)
         {
-            string x = "";
-            x = SaveFile(pBusqueda.pArchivo, pBusqueda.CV);
+            string resultado = SaveFile(pBusqueda.pArchivo, pBusqueda.CV);
             // SaveFile returns "1" on success; any other value is returned instead of inserting.
-            if (x == "1")
+            if (resultado == "1")
             {
                 return new DaoProspecto().SP_SET_INSERT_Prospecto(pBusqueda);
             }
             else
             {
-                return x;
+                return resultado;
             }
             
         }
@@ -32,9 +31,8 @@ namespace Business.General
         /// </summary>
         private string SaveFile(Byte[] Doc, string sNombre) {
             
-            string Str_ruta = "";
             string Str_base = Path.GetFullPath("C:\\Inetpub\\wwwroot\\Evtato\\EvtatoNewVersion\\files\\");
-            Str_ruta = Path.GetFullPath(Path.Combine(Str_base, sNombre ?? ""));
+            string Str_ruta = Path.GetFullPath(Path.Combine(Str_base, sNombre ?? ""));
             // Rejects names that resolve outside the base folder, such as "..\x", or that resolve
             // to the folder itself.
             if (!Str_ruta.StartsWith(Str_base, StringComparison.OrdinalIgnoreCase) || Str_ruta.Length <= Str_base.Length)

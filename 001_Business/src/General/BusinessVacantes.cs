@@ -55,7 +55,7 @@ namespace Business.General
                 int idVacante;
                 // Parsing to int means only digits reach the concatenated SQL; text such as "5 or
                 // 1=1" returns an empty list.
-                if (!int.TryParse(Convert.ToString(parametros.idvacante), out idVacante))
+                if (!int.TryParse(parametros.idvacante, out idVacante))
                     return consulta;
                 // No Sts filter here, so inactive postings can still be read by id.
                 DataTable dt = new DaoVacantes().ObtenerVacantes("SELECT * FROM Vacantes WHERE idempresa = 6 And idvacante = " + idVacante);
