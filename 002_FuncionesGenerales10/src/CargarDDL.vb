@@ -425,7 +425,6 @@ Public Class CargarDDL
         Dim dFechaPaso As Date
 
         ElementoLLenar.Items.Clear()
-        dFechaPaso = dFechaInicial
 
         If sIngresarMensaje Then
             ElementoLLenar.Items.Add(New ListItem(sTexto, "0"))

@@ -402,7 +402,6 @@ Public Class Cargar_Informacion
         Dim sCadena As String = "Indice|I¬Descripcion|S"
         dsMes = odLlenarInfo.Crear_DataSet_String(sCadena)
         iMeses = 0
-        dFecha = dFechaInicial
 
         If sIngresarMensaje = True Then
             sCadena = "Indice|0|I¬Descripcion|" & sTexto & "|S"

@@ -233,8 +233,8 @@ Public Class Formateo
     Public Function FormatoPorcentaje(ByVal str_Porcentaje As String _
                                       , ByVal bl_Decimal As Boolean, ByVal int_Digitos As Integer) As String
         Try
-            Dim i, int_Longitud, int_Contador, int_Diferencia, int_Cantidad_Grupos As Integer
-            Dim go As Double, Res, Mas_Mayor_Menor, sVal_MostrarAMayoresMenores As String
+            Dim int_Longitud, int_Contador, int_Diferencia, int_Cantidad_Grupos As Integer
+            Dim Mas_Mayor_Menor As String
             Dim Probar_punto As Integer
 
             Probar_punto = str_Porcentaje.IndexOf(",")
@@ -331,8 +331,8 @@ Public Class Formateo
     Public Function FormatoPrecio(ByVal str_Precio As String _
                                   , ByVal bl_Decimal As Boolean, ByVal int_Digitos As Integer) As String
         Try
-            Dim i, int_Longitud, int_Contador, int_Diferencia, int_Cantidad_Grupos As Integer
-            Dim go As Double, Res, Mas_Mayor_Menor, sVal_MostrarAMayoresMenores As String
+            Dim int_Longitud, int_Contador, int_Diferencia, int_Cantidad_Grupos As Integer
+            Dim Mas_Mayor_Menor As String
             Dim Probar_punto As Integer
 
             Probar_punto = str_Precio.IndexOf(",")
@@ -416,8 +416,8 @@ Public Class Formateo
     ''' </summary>
     Public Function FormatoCantidad(ByVal str_Cantidad As String) As String
         Try
-            Dim i, int_Longitud, int_Contador, int_Diferencia, int_Cantidad_Grupos As Integer
-            Dim go As Double, Res, Mas_Mayor_Menor, sVal_MostrarAMayoresMenores As String
+            Dim int_Longitud, int_Contador, int_Diferencia, int_Cantidad_Grupos As Integer
+            Dim Mas_Mayor_Menor As String
             Dim Probar_punto As Integer
 
             Probar_punto = str_Cantidad.IndexOf(",")
@@ -506,7 +506,7 @@ Public Class Formateo
     ''' or shorter text, gives "Fecha Incorrecta".
     ''' </summary>
     Public Function Formato_Fecha_BaseDatos(ByVal str_Fecha As String) As String
-        Dim larg As Integer, vdia As String, vmes As String, vano As String, vpos1, vpos2 As Integer, Mes_Nombre As String, Mes As String
+        Dim larg As Integer, vdia As String, vmes As String, vano As String, vpos1, vpos2 As Integer
         Try
             larg = str_Fecha.Length
             If larg = 10 Then
@@ -524,7 +524,6 @@ Public Class Formateo
                     Formato_Fecha_BaseDatos = "Fecha Incorrecta"
                     Exit Try
                 End If
-                vpos2 = vpos1 + 1
                 vpos2 = InStr((vpos1 + 1), str_Fecha, "/", CompareMethod.Binary)
                 If vpos2 = 0 Then
                     vpos2 = InStr((vpos1 + 1), str_Fecha, "-", CompareMethod.Binary)
@@ -664,7 +663,7 @@ Public Class Formateo
     ''' </summary>
     Public Function Formatea_FichaHistorica(ByVal str_Cadena As String, ByVal bl_IsHTML As Boolean) As String
         Dim vchar_actual, vchar_siguiente, vchar_Tercero As Char, int_Contador As Integer
-        Dim Status_Comienzo_texto As Integer, FichaHistorica As String, espacios As Integer
+        Dim Status_Comienzo_texto As Integer, FichaHistorica As String
         Try
             int_Contador = 0
             ' The For Each value is never read. int_Contador does the indexing and can jump by
@@ -782,7 +781,7 @@ Public Class Formateo
         ' str_Numero must be a plain non-negative number with one separator character. This
         ' conversion sits outside the Try, so non-numeric text raises to the caller.
         Dim str_Parte_Entera As String = Int(str_Numero)
-        Dim indice, int_Diferencia As Integer, pos_Decimal_Numero As String, resultado As Double
+        Dim indice As Integer, pos_Decimal_Numero As String, resultado As Double
         Dim Longitud_Res As Integer
         Try
             ' With no separator there are no decimals, and the decimal part becomes int_Decimales

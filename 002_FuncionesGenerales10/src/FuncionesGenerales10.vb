@@ -67,11 +67,10 @@ Public Class Encriptacion
     End Function
 
     Public Function ExtraeValoresSerie(ByVal NumeroSerie As String) As String
-        Dim iLongitudSerie, iFor As Integer
+        Dim iFor As Integer
         Dim sSerieBase, Cadena As String
-        Dim lValor, lValorDigito As Long
+        Dim lValorDigito As Long
 
-        iLongitudSerie = Len(NumeroSerie)
         sSerieBase = NumeroSerie
         Cadena = ""
         For iFor = Len(sSerieBase) To 1 Step -2
@@ -82,14 +81,9 @@ Public Class Encriptacion
     End Function
 
     Private Function Encripta(ByVal Información As String, ByVal Aleatorio As Long, ByVal ResultadoNumerico As Boolean) As String
-        Dim iLongitud, iAdicion, iFor As Integer
+        Dim iAdicion, iFor As Integer
         Dim sCadena As String
         Dim lTotal, lAcumuladoAux As Long
-
-        '*mostrar que el número de dígitos es par, lo que permite seguir *
-        '*encriptando, en caso de no serlo se agrega un dígito más       *
-        iLongitud = Len(Información)
-        If iLongitud Mod 2 <> 0 Then iLongitud = iLongitud + 1
 
         '*Obtener la cadena a encriptar      *
         sCadena = Información
@@ -119,8 +113,7 @@ Public Class Encriptacion
 
     Private Function DesEncripta(ByVal Informacion As String, ByVal ResultadoNumerico As Boolean) As String
         Dim iAdicion As Long
-        Dim Cadena1, Cadena2, RegresaCadena As String
-        Dim lValorDigito As Integer
+        Dim Cadena1, Cadena2 As String
         Dim Lugar As Integer
         Dim lAcumuladoAux, lAcumulado As Long
 
@@ -395,7 +388,7 @@ Public Class Encriptacion
         Dim strCadenaDesEncriptada As String = ""
         Dim strCadenaTexto As String
         Dim strCadenaValidacionEncrip As String = ""
-        Dim strImpares1, strPares, strImpares2 As String
+        Dim strImpares1, strImpares2 As String
         Dim strPares1, strPares2, strImpares3 As String
         Dim ArrayCadena(3) As String
 
@@ -493,9 +486,6 @@ Public Class Encriptacion
         Dim iPosI, iPosF As Integer
         Dim strCadenaValida, strCadenaParametro As String
         Dim ArrayCadena(3) As String
-
-        strCadenaValida = ""
-        iPosI = 0
 
         Try
 
@@ -601,11 +591,10 @@ Public Class EncriptacionURLWEB
     End Function
 
     Private Function ExtraeValoresSerie(ByVal NumeroSerie As String) As String
-        Dim iLongitudSerie, iFor As Integer
+        Dim iFor As Integer
         Dim sSerieBase, Cadena As String
-        Dim lValor, lValorDigito As Long
+        Dim lValorDigito As Long
 
-        iLongitudSerie = Len(NumeroSerie)
         sSerieBase = NumeroSerie
         Cadena = ""
         For iFor = Len(sSerieBase) To 1 Step -2
@@ -616,14 +605,9 @@ Public Class EncriptacionURLWEB
     End Function
 
     Private Function Encripta(ByVal Información As String, ByVal Aleatorio As Long) As String
-        Dim iLongitud, iAdicion, iFor As Integer
+        Dim iAdicion, iFor As Integer
         Dim sCadena As String
         Dim lTotal, lAcumuladoAux As Long
-
-        '*mostrar que el número de dígitos es par, lo que permite seguir *
-        '*encriptando, en caso de no serlo se agrega un dígito más       *
-        iLongitud = Len(Información)
-        If iLongitud Mod 2 <> 0 Then iLongitud = iLongitud + 1
 
         '*Obtener la cadena a encriptar      *
         sCadena = Información
@@ -660,8 +644,7 @@ Public Class EncriptacionURLWEB
 
     Private Function DesEncripta(ByVal Informacion As String) As String
         Dim iAdicion As Long
-        Dim Cadena1, Cadena2, RegresaCadena As String
-        Dim lValorDigito As Integer
+        Dim Cadena1, Cadena2 As String
         Dim Lugar As Integer
         Dim lAcumuladoAux, lAcumulado As Long
 

@@ -32,11 +32,10 @@ Public Class OperacionDataSet
     ' **********************************************************************************************************
     Public Function ImportarSeleccionadosDeDataSet(ByVal Ds_General As DataSet, ByVal str_NoTabla As String, _
                                                  ByVal str_Seleccionado As String, ByVal Str_NomCampo As String) As DataSet
-        Dim Dt_Maestra As New DataTable
-        Dim objDato = New Object
+        Dim Dt_Maestra As DataTable
+        Dim objDato As Object
         Dim data_view As DataView
         Dim objDataRowView As DataRowView
-        Dim str_NombreObjeto As String
         Dim fv As New Validaciones
 
         Try
@@ -90,10 +89,8 @@ Public Class OperacionDataSet
                                         ByVal int_TipoObjeto As Integer) As DataSet
 
         Dim objDataGridItem As GridViewRow
-        Dim dr As DataRow
         Dim objDato As Object
         Dim data_view As DataView
-        Dim i As Integer
         Dim blnAux As Boolean
 
         If IsNumeric(str_Tabla) Then
@@ -147,11 +144,9 @@ Public Class OperacionDataSet
                                          ByVal Dg_General As GridView, ByVal int_PosIdGrid As Integer, ByVal int_IndicePosGridObj As Integer, _
                                          ByVal int_TipoObjeto As Integer)
         Dim objDataGridItem As GridViewRow
-        Dim dr As DataRow
         Dim objDato As Object
         Dim fv As New Validaciones
         Dim data_view As DataView
-        Dim i As Integer
 
         If IsNumeric(str_Tabla) Then
             objDato = CInt(str_Tabla)
@@ -272,7 +267,6 @@ Public Class OperacionDataSet
         ' SortExpr holds a view sort expression such as "Nombre DESC". With no attribute, the view
         ' keeps whatever sort it already had.
         If sort_order IsNot Nothing AndAlso sort_order.ToString() <> "" Then
-            dv_DataView = ds_General.Tables(objDato).DefaultView
             dv_DataView.Sort = sort_order.ToString()
             Return dv_DataView
         Else
@@ -311,7 +305,6 @@ Public Class OperacionDataSet
         ' The sort is built as field plus direction, e.g. "Fecha DESC" when OrdenarAscendente is
         ' False. With no field the view keeps the sort it has.
         If strcampo IsNot Nothing AndAlso strcampo.ToString() <> "" Then
-            myDataView = MyDataSet.Tables(objDato).DefaultView
             myDataView.Sort = strcampo.ToString & " " & sort_order
             Return myDataView
 

@@ -285,7 +285,6 @@ Public Class Validaciones
     Private Function CreaCampoError() As DataSet
         Dim ds_Errores As New DataSet
         Dim dt_Tabla As New DataTable
-        Dim fila As DataRow
 
         dt_Tabla.Columns.Add("DsCancelado", GetType(System.String))
         dt_Tabla.Columns.Add("DsDescError", GetType(System.String))
@@ -296,7 +295,6 @@ Public Class Validaciones
     Private Function CreaCampoError_AUTONET() As DataSet
         Dim ds_Errores As New DataSet
         Dim dt_Tabla As New DataTable
-        Dim fila As DataRow
 
         dt_Tabla.Columns.Add("DS_NUMSEC", GetType(System.String))
         dt_Tabla.Columns.Add("DS_TEXTO", GetType(System.String))
@@ -313,21 +311,11 @@ Public Class Validaciones
     ''' </summary>
     Public Function ValidaCantidad(ByVal str_Cantidad As String, ByVal bl_ValidaCero As Boolean, ByVal bl_ValidaNegativos As Boolean, ByVal bl_ValidaPuntoDecimal As Boolean) As String()
         ' The array has three slots. Slot 0 holds the code "1" or "-1" and slot 1 holds the
-        ' message, "--" when valid. Both are replaced by the result of ValidacionCantidad.
-        Dim str_RegValidacion(2) As String
-        str_RegValidacion(0) = "1"
-        str_RegValidacion(1) = "--"
-
-        str_RegValidacion = ValidacionCantidad(str_Cantidad, bl_ValidaCero, bl_ValidaNegativos, bl_ValidaPuntoDecimal, True)
-        Return str_RegValidacion
+        ' message, "--" when valid.
+        Return ValidacionCantidad(str_Cantidad, bl_ValidaCero, bl_ValidaNegativos, bl_ValidaPuntoDecimal, True)
     End Function
     Public Function ValidaCantidad(ByVal str_Cantidad As String, ByVal bl_ValidaCero As Boolean, ByVal bl_ValidaNegativos As Boolean, ByVal bl_ValidaPuntoDecimal As Boolean, ByVal bl_ValidaEspacio As Boolean) As String()
-        Dim str_RegValidacion(2) As String
-        str_RegValidacion(0) = "1"
-        str_RegValidacion(1) = "--"
-
-        str_RegValidacion = ValidacionCantidad(str_Cantidad, bl_ValidaCero, bl_ValidaNegativos, bl_ValidaPuntoDecimal, bl_ValidaEspacio)
-        Return str_RegValidacion
+        Return ValidacionCantidad(str_Cantidad, bl_ValidaCero, bl_ValidaNegativos, bl_ValidaPuntoDecimal, bl_ValidaEspacio)
     End Function
     Private Function ValidacionCantidad(ByVal str_Cantidad As String, ByVal bl_ValidaCero As Boolean, ByVal bl_ValidaNegativos As Boolean, ByVal bl_ValidaPuntoDecimal As Boolean, ByVal bl_ValidaEspacio As Boolean) As String()
         Dim str_RegValidacion(2) As String
