@@ -394,7 +394,7 @@ Public Class CargarDDL
         '										 iNumeroMeses  -> Numero de meses que se van a visualizar
 
 
-        Return Proceso_LlenarDDL_Mes_Anio(ElementoLLenar, dFechaInicial, iTipoFormatoMes, sSimboloSeparacion, iNumeroMeses, bIngresarMensaje, sTexto, False, (False))
+        Return Proceso_LlenarDDL_Mes_Anio(ElementoLLenar, dFechaInicial, iTipoFormatoMes, sSimboloSeparacion, iNumeroMeses, bIngresarMensaje, sTexto, False, False)
     End Function
 
     Public Function LlenarDDL_Mes_Anio(ByVal ElementoLLenar As DropDownList, ByVal dFechaInicial As Date, ByVal iTipoFormatoMes As Integer, ByVal sSimboloSeparacion As String, ByVal iNumeroMeses As String, ByVal bIngresarMensaje As Boolean, ByVal sTexto As String, ByVal bMostrarSecuenciaRegresiva As Boolean, ByVal bIndiceCompletoYYYYMM As Boolean) As DropDownList
@@ -481,7 +481,6 @@ Public Class CargarDDL
         Dim FuncionesGenerales As New Validaciones
 
 
-        Dim Ds As New DataSet()
         Dim OperacionDataSet As New OperacionDataSet
 
         ' A numeric name is used as a table index and any other as a table name. i_Tabla is an
@@ -494,13 +493,12 @@ Public Class CargarDDL
 
         Try
 
-            Ds = Ds_Informacion
             ' When the table has no data nothing is bound, and the list is not cleared here. The
             ' prompt and the selection below still run on whatever items the list already holds.
-            If FuncionesGenerales.ExisteInfoEnDATASET(Ds, i_Tabla) = True Then
+            If FuncionesGenerales.ExisteInfoEnDATASET(Ds_Informacion, i_Tabla) = True Then
 
                 'validacion para que exista el campo clave solicitado
-                If FuncionesGenerales.VerificaExistenciaCampo(Ds, i_Tabla, sCampoClave) = False Then
+                If FuncionesGenerales.VerificaExistenciaCampo(Ds_Informacion, i_Tabla, sCampoClave) = False Then
                     'Ojo, no se le puede pasar un elemento con valor en blanco, debido
                     'a que marca me causa un error, por lo cual se le pasa un cero
                     'que se va a validar cuando no se liste.
@@ -510,7 +508,7 @@ Public Class CargarDDL
                 End If
 
                 'validacion para que exista el campo Descripcion
-                If FuncionesGenerales.VerificaExistenciaCampo(Ds, i_Tabla, sCampoDescripcion) = False Then
+                If FuncionesGenerales.VerificaExistenciaCampo(Ds_Informacion, i_Tabla, sCampoDescripcion) = False Then
                     'Ojo, no se le puede pasar un elemento con valor en blanco, debido
                     'a que marca me causa un error, por lo cual se le pasa un cero
                     'que se va a validar cuando no se liste.
@@ -520,16 +518,16 @@ Public Class CargarDDL
 
                 With ElementoLLenar
                     If PidoOrdenacion = False Then
-                        .DataSource = Ds.Tables.Item(i_Tabla)
+                        .DataSource = Ds_Informacion.Tables.Item(i_Tabla)
                     Else
                         ' The sorting helper always receives the table as text, even when it was
                         ' given as an index.
-                        .DataSource = OperacionDataSet.OrdenaColumnaEnDataSet(Ds, CStr(i_Tabla), sCampoDescripcion, OrdenarAscendente)
+                        .DataSource = OperacionDataSet.OrdenaColumnaEnDataSet(Ds_Informacion, CStr(i_Tabla), sCampoDescripcion, OrdenarAscendente)
                     End If
                     ' Declara el campo a desplegar
-                    .DataTextField = Ds.Tables.Item(i_Tabla).Columns(sCampoDescripcion).ToString
+                    .DataTextField = Ds_Informacion.Tables.Item(i_Tabla).Columns(sCampoDescripcion).ToString
                     ' Declara el valor de cada lista
-                    .DataValueField = Ds.Tables.Item(i_Tabla).Columns(sCampoClave).ToString
+                    .DataValueField = Ds_Informacion.Tables.Item(i_Tabla).Columns(sCampoClave).ToString
 
                     ' Unless AppendDataBoundItems is set, DataBind replaces the items from the
                     ' data source, so the prompt is added afterwards and ends up last in the list.
@@ -553,7 +551,7 @@ Public Class CargarDDL
             'Ojo, no se le puede pasar un elemento con valor en blanco, debido
             'a que marca me causa un error, por lo cual se le pasa un cero
             'que se va a validar cuando no se liste.
-            ElementoLLenar.Items.Add(New ListItem(ex.Message.ToString, "0"))
+            ElementoLLenar.Items.Add(New ListItem(ex.Message, "0"))
             Return ElementoLLenar
         End Try
 

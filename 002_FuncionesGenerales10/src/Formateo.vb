@@ -496,7 +496,7 @@ Public Class Formateo
                 End If
             Next dbl_i
         Catch ex As Exception
-            Return ex.Message.ToString
+            Return ex.Message
         End Try
     End Function
     ''' <summary>
@@ -613,7 +613,7 @@ Public Class Formateo
 
             Cadena_a_FormatoTitulo = V_Cadena
         Catch ex As Exception
-            Return ex.Message.ToString
+            Return ex.Message
         End Try
     End Function
     Public Function Rellena_Cadena(ByVal str_Cadena As String, ByVal int_Longitud_Requerida As Integer, ByVal bl_IsHTML As Boolean, ByVal str_Caracter As String) As String
@@ -653,7 +653,7 @@ Public Class Formateo
                 Return str_Cadena
             End If
         Catch ex As Exception
-            Return ex.Message.ToString
+            Return ex.Message
         End Try
     End Function
 
@@ -710,7 +710,7 @@ Public Class Formateo
 
             Return FichaHistorica
         Catch ex As Exception
-            Return ex.Message.ToString
+            Return ex.Message
         End Try
     End Function
     ''' <summary>
@@ -743,7 +743,7 @@ Public Class Formateo
             Next
             Quita_Acentos = Texto
         Catch ex As Exception
-            Return ex.Message.ToString
+            Return ex.Message
         End Try
     End Function
     ''' <summary>
@@ -773,7 +773,7 @@ Public Class Formateo
             Next
             Return Texto
         Catch ex As Exception
-            Return ex.Message.ToString
+            Return ex.Message
         End Try
     End Function
 
@@ -836,7 +836,7 @@ Public Class Formateo
             Redondea_Cantidad = str_Parte_Entera & If(int_Decimales > 0, "." & pos_Decimal_Numero, "")
             Return Redondea_Cantidad
         Catch ex As Exception
-            Return ex.Message.ToString
+            Return ex.Message
         End Try
     End Function
 
@@ -859,7 +859,7 @@ Public Class Formateo
                 If vAntesPunto(1).Length < Decimales_a_Truncar Then
                     str_Despues = Rellenado_de_Cadena(vAntesPunto(1), Decimales_a_Truncar, False, "0", False)
                 Else
-                    str_Despues = vAntesPunto(1).ToString.Substring(0, Decimales_a_Truncar)
+                    str_Despues = vAntesPunto(1).Substring(0, Decimales_a_Truncar)
                 End If
             End If
             str_respuesta = str_Antes & "." & str_Despues
@@ -867,7 +867,7 @@ Public Class Formateo
         Catch ex As Exception
             ' A failure comes back as "0|" plus the exception message, so it can be told apart by
             ' that prefix.
-            str_respuesta = "0|" & ex.Message.ToString
+            str_respuesta = "0|" & ex.Message
             Return str_respuesta
         End Try
     End Function
@@ -957,7 +957,7 @@ Public Class Formateo
                 Return sCadena
             End If
         Catch ex As Exception
-            Return ex.Message.ToString
+            Return ex.Message
         End Try
     End Function
 

@@ -92,17 +92,17 @@ Public Class FuncionesArchivosLog
                 If bMostrarHora Then
                     escritor.WriteLine(sHoraAhora & sTexto)
                 Else
-                    escritor.WriteLine((sTexto))
+                    escritor.WriteLine(sTexto)
                 End If
             Else
-                escritor.WriteLine((sTexto))
+                escritor.WriteLine(sTexto)
             End If
             escritor.Close()
             f_EnviaDato = "1"
         Catch ex As Exception
             ' Any failure comes back as message text in place of "1", so callers must compare the
             ' result with "1". A file left open by the failure is closed.
-            f_EnviaDato = ex.Message.ToString
+            f_EnviaDato = ex.Message
             Try : stream.Close() : Catch : End Try
         End Try
     End Function
@@ -117,7 +117,6 @@ Public Class FuncionesArchivosLog
         ' Levels are checked and created in order (root, process, year, month) so each parent
         ' exists before its child. Dir returns an empty string when the folder is not found.
         Dim RutaBase As String = "C:\LOGS"
-        Dim sNombreFinalArchivo As String = sNombreArchivo
         If Len(Dir(RutaBase, FileAttribute.Directory)) = 0 Then
             MkDir(RutaBase) 'crea ruta programa
         End If
@@ -138,7 +137,7 @@ Public Class FuncionesArchivosLog
         ' The result has the form
         ' C:\LOGS\<sProceso>\<year>\<sMes>-<sDesMes>\<sNombreArchivo>_<sDia>.txt. Calls with the
         ' same process, name and sDia in the same month folder append to one file.
-        CreaNombresArchivos = RutaBase & RutaBasePrograma & "\" & sNombreFinalArchivo & "_" & sDia() & ".txt"
+        CreaNombresArchivos = RutaBase & RutaBasePrograma & "\" & sNombreArchivo & "_" & sDia() & ".txt"
     End Function
 #End Region
 End Class

@@ -8,9 +8,7 @@ Public Class FuncionesDirectorios
         ' Returns "1" on success, or the exception message on any failure.
         Try
             Dim largo_cadena As String, subcadenas() As String
-            largo_cadena = ""
-            largo_cadena = Ruta
-            subcadenas = largo_cadena.Split("\")
+            subcadenas = Ruta.Split("\")
             ' The path is built one segment at a time from the first segment, creating each
             ' missing level. For example, "C:\A\B" checks "C:\A" and then "C:\A\B". A path with no
             ' "\" is created as it is.
@@ -24,7 +22,7 @@ Public Class FuncionesDirectorios
             Next
             Return "1"
         Catch ex As Exception
-            Return ex.Message.ToString
+            Return ex.Message
 
         End Try
     End Function

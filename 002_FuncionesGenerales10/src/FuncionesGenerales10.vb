@@ -68,13 +68,12 @@ Public Class Encriptacion
 
     Public Function ExtraeValoresSerie(ByVal NumeroSerie As String) As String
         Dim iFor As Integer
-        Dim sSerieBase, Cadena As String
+        Dim Cadena As String
         Dim lValorDigito As Long
 
-        sSerieBase = NumeroSerie
         Cadena = ""
-        For iFor = Len(sSerieBase) To 1 Step -2
-            lValorDigito = ExtraeDigito(Val(Mid(sSerieBase, iFor, 1)))
+        For iFor = Len(NumeroSerie) To 1 Step -2
+            lValorDigito = ExtraeDigito(Val(Mid(NumeroSerie, iFor, 1)))
             Cadena = Trim(Str(lValorDigito)) & Cadena
         Next
         Return Cadena
@@ -82,11 +81,7 @@ Public Class Encriptacion
 
     Private Function Encripta(ByVal Información As String, ByVal Aleatorio As Long, ByVal ResultadoNumerico As Boolean) As String
         Dim iAdicion, iFor As Integer
-        Dim sCadena As String
         Dim lTotal, lAcumuladoAux As Long
-
-        '*Obtener la cadena a encriptar      *
-        sCadena = Información
 
         '*Convertir el valor de "Aleatorio" en un dígito,                        *
         '*el cual servirá para encriptar el primero bloque de datos a encriptar *
@@ -95,9 +90,9 @@ Public Class Encriptacion
         '*futuras                                                               *
         lAcumuladoAux = iAdicion
         Encripta = ""
-        For iFor = Len(sCadena) To 1 Step -3
+        For iFor = Len(Información) To 1 Step -3
             '*Obtener la suma de los dígitos que estan señalando *
-            lTotal = Val(Mid(sCadena, iFor - 2, 3)) + lAcumuladoAux
+            lTotal = Val(Mid(Información, iFor - 2, 3)) + lAcumuladoAux
             Encripta = Format(lTotal, "000") & Encripta
             lAcumuladoAux = ExtraeDigito(lTotal)
         Next
@@ -113,7 +108,7 @@ Public Class Encriptacion
 
     Private Function DesEncripta(ByVal Informacion As String, ByVal ResultadoNumerico As Boolean) As String
         Dim iAdicion As Long
-        Dim Cadena1, Cadena2 As String
+        Dim Cadena2 As String
         Dim Lugar As Integer
         Dim lAcumuladoAux, lAcumulado As Long
 
@@ -132,9 +127,6 @@ Public Class Encriptacion
         iAdicion = Val(Mid(Informacion, Lugar - 2, 3))
 
 
-        '*Tomar la cadena a desencriptar *
-        Cadena1 = Informacion
-
         '*No hay byte anterior por ser el primero por tanto byte anterior *
         '*se iguala a iAdicion *
         lAcumuladoAux = ExtraeDigito(iAdicion)
@@ -145,13 +137,13 @@ Public Class Encriptacion
         '*ya que estos últimos dígitos al momento de encriptar en el proceso    *
         '*Encripta() se agregan, y no fueron considerados para el proceso de        *
         '*encriptación, por lo mismo no deben ser considerados para desencriptar    *
-        For Lugar = Len(Cadena1) - 3 To 1 Step -3
+        For Lugar = Len(Informacion) - 3 To 1 Step -3
             If Lugar < 3 Then
                 Return "123"
             End If
-            lAcumulado = Val(Mid(Cadena1, Lugar - 2, 3)) - lAcumuladoAux
+            lAcumulado = Val(Mid(Informacion, Lugar - 2, 3)) - lAcumuladoAux
             Cadena2 = Format(lAcumulado, "000") & Cadena2
-            lAcumuladoAux = ExtraeDigito(Val(Mid(Cadena1, Lugar - 2, 3)))
+            lAcumuladoAux = ExtraeDigito(Val(Mid(Informacion, Lugar - 2, 3)))
         Next
 
         Return Cadena2
@@ -540,7 +532,7 @@ Public Class Encriptacion
 
 
         Catch ex As Exception
-            Return ex.Message.ToString
+            Return ex.Message
         End Try
 
     End Function
@@ -592,13 +584,12 @@ Public Class EncriptacionURLWEB
 
     Private Function ExtraeValoresSerie(ByVal NumeroSerie As String) As String
         Dim iFor As Integer
-        Dim sSerieBase, Cadena As String
+        Dim Cadena As String
         Dim lValorDigito As Long
 
-        sSerieBase = NumeroSerie
         Cadena = ""
-        For iFor = Len(sSerieBase) To 1 Step -2
-            lValorDigito = ExtraeDigito(Val(Mid(sSerieBase, iFor, 1)))
+        For iFor = Len(NumeroSerie) To 1 Step -2
+            lValorDigito = ExtraeDigito(Val(Mid(NumeroSerie, iFor, 1)))
             Cadena = Trim(Str(lValorDigito)) & Cadena
         Next
         Return Cadena
@@ -606,11 +597,7 @@ Public Class EncriptacionURLWEB
 
     Private Function Encripta(ByVal Información As String, ByVal Aleatorio As Long) As String
         Dim iAdicion, iFor As Integer
-        Dim sCadena As String
         Dim lTotal, lAcumuladoAux As Long
-
-        '*Obtener la cadena a encriptar      *
-        sCadena = Información
 
         '*Convertir el valor de "Aleatorio" en un dígito,                        *
         '*el cual servirá para encriptar el primero bloque de datos a encriptar *
@@ -619,9 +606,9 @@ Public Class EncriptacionURLWEB
         '*futuras                                                               *
         lAcumuladoAux = iAdicion
         Encripta = ""
-        For iFor = Len(sCadena) To 1 Step -3
+        For iFor = Len(Información) To 1 Step -3
             '*Obtener la suma de los dígitos que estan señalando *
-            lTotal = Val(Mid(sCadena, iFor - 2, 3)) + lAcumuladoAux
+            lTotal = Val(Mid(Información, iFor - 2, 3)) + lAcumuladoAux
             Encripta = Format(lTotal, "000") & Encripta
             lAcumuladoAux = ExtraeDigito(lTotal)
         Next
@@ -644,7 +631,7 @@ Public Class EncriptacionURLWEB
 
     Private Function DesEncripta(ByVal Informacion As String) As String
         Dim iAdicion As Long
-        Dim Cadena1, Cadena2 As String
+        Dim Cadena2 As String
         Dim Lugar As Integer
         Dim lAcumuladoAux, lAcumulado As Long
 
@@ -668,9 +655,6 @@ Public Class EncriptacionURLWEB
 
         iAdicion = Val(Mid(Informacion, Lugar - 2, 3))
 
-        '*Tomar la cadena a desencriptar *
-        Cadena1 = Informacion
-
         '*No hay byte anterior por ser el primero por tanto byte anterior *
         '*se iguala a iAdicion *
         lAcumuladoAux = ExtraeDigito(iAdicion)
@@ -681,13 +665,13 @@ Public Class EncriptacionURLWEB
         '*ya que estos últimos dígitos al momento de encriptar en el proceso    *
         '*Encripta() se agregan, y no fueron considerados para el proceso de        *
         '*encriptación, por lo mismo no deben ser considerados para desencriptar    *
-        For Lugar = Len(Cadena1) - 3 To 1 Step -3
+        For Lugar = Len(Informacion) - 3 To 1 Step -3
             If Lugar < 3 Then
                 Return "123"
             End If
-            lAcumulado = Val(Mid(Cadena1, Lugar - 2, 3)) - lAcumuladoAux
+            lAcumulado = Val(Mid(Informacion, Lugar - 2, 3)) - lAcumuladoAux
             Cadena2 = Format(lAcumulado, "000") & Cadena2
-            lAcumuladoAux = ExtraeDigito(Val(Mid(Cadena1, Lugar - 2, 3)))
+            lAcumuladoAux = ExtraeDigito(Val(Mid(Informacion, Lugar - 2, 3)))
         Next
 
         Return Cadena2

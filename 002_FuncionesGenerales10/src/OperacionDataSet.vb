@@ -266,8 +266,8 @@ Public Class OperacionDataSet
 
         ' SortExpr holds a view sort expression such as "Nombre DESC". With no attribute, the view
         ' keeps whatever sort it already had.
-        If sort_order IsNot Nothing AndAlso sort_order.ToString() <> "" Then
-            dv_DataView.Sort = sort_order.ToString()
+        If sort_order IsNot Nothing AndAlso sort_order <> "" Then
+            dv_DataView.Sort = sort_order
             Return dv_DataView
         Else
             Return dv_DataView
@@ -301,11 +301,10 @@ Public Class OperacionDataSet
         End If
 
         myDataView = MyDataSet.Tables(objDato).DefaultView
-        Dim strcampo As String = CampoAOrdenar
         ' The sort is built as field plus direction, e.g. "Fecha DESC" when OrdenarAscendente is
         ' False. With no field the view keeps the sort it has.
-        If strcampo IsNot Nothing AndAlso strcampo.ToString() <> "" Then
-            myDataView.Sort = strcampo.ToString & " " & sort_order
+        If CampoAOrdenar IsNot Nothing AndAlso CampoAOrdenar <> "" Then
+            myDataView.Sort = CampoAOrdenar & " " & sort_order
             Return myDataView
 
         Else
@@ -412,10 +411,10 @@ Public Class OperacionDataSet
                 If sSeparador_Arreglo(2) = "I" Or sSeparador_Arreglo(2) = "i" Then
                     ' Val reads the leading number and ignores the rest: Val("12abc") is 12 and
                     ' Val("abc") is 0.
-                    drNewRow.Item(sSeparador_Arreglo(0)) = Val(sSeparador_Arreglo(1).ToString)
+                    drNewRow.Item(sSeparador_Arreglo(0)) = Val(sSeparador_Arreglo(1))
                 ElseIf sSeparador_Arreglo(2) = "S" Or sSeparador_Arreglo(2) = "s" Then
 
-                    drNewRow.Item(sSeparador_Arreglo(0)) = sSeparador_Arreglo(1).ToString
+                    drNewRow.Item(sSeparador_Arreglo(0)) = sSeparador_Arreglo(1)
                 End If
             Next
             ' Añadir Linea al Data Table
@@ -492,10 +491,10 @@ Public Class OperacionDataSet
                 ' Each field is "Name|Value|Type", e.g. "Id|7|I¬Nombre|Ana|S". A value that itself
                 ' contains "|" shifts the type into the wrong position.
                 If sSeparador_Corta(2) = "I" Or sSeparador_Corta(2) = "i" Then
-                    drNewRow.Item(sSeparador_Corta(0)) = Val(sSeparador_Corta(1).ToString)
+                    drNewRow.Item(sSeparador_Corta(0)) = Val(sSeparador_Corta(1))
                 ElseIf sSeparador_Corta(2) = "S" Or sSeparador_Corta(2) = "s" Then
 
-                    drNewRow.Item(sSeparador_Corta(0)) = sSeparador_Corta(1).ToString
+                    drNewRow.Item(sSeparador_Corta(0)) = sSeparador_Corta(1)
                 End If
             Next
             ' Añadir Linea al Data Table
