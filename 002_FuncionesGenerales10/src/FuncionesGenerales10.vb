@@ -266,20 +266,20 @@ Public Class Encriptacion
 
     Private Function F_ObtieneValorAleatorio(ByVal iNumeroMaximoPermitido As Integer, ByVal iValorFijo As Integer) As Integer
 
-        Dim iNumeroCapicua As Integer
+        Dim iNumeroAleatorio As Integer
 
         Dim aBytes(3) As Byte
 
         Do While True
             ' A value from 1 to iValorFijo, drawn by the cryptographic generator.
             oGenerador.GetBytes(aBytes)
-            iNumeroCapicua = (BitConverter.ToUInt32(aBytes, 0) Mod iValorFijo) + 1
-            If iNumeroCapicua < iNumeroMaximoPermitido Then Exit Do
+            iNumeroAleatorio = (BitConverter.ToUInt32(aBytes, 0) Mod iValorFijo) + 1
+            If iNumeroAleatorio < iNumeroMaximoPermitido Then Exit Do
             ' No value below a maximum of 1 or less exists, so 0 comes back.
             If iNumeroMaximoPermitido <= 1 Then Return 0
         Loop
 
-        Return iNumeroCapicua
+        Return iNumeroAleatorio
 
     End Function
 
@@ -291,7 +291,7 @@ Public Class Encriptacion
 
         For iContador = 0 To pCadena.Length - 1
             sCaracter = pCadena.Substring(iContador, 1)
-            If Me.CarcterValido(sCaracter) Then
+            If Me.CaracterValido(sCaracter) Then
                 sResultado &= sCaracter
             Else
                 sResultado &= "T"
@@ -302,7 +302,7 @@ Public Class Encriptacion
 
     End Function
 
-    Private Function CarcterValido(ByVal pChar As Char) As Boolean
+    Private Function CaracterValido(ByVal pChar As Char) As Boolean
 
         Select Case Asc(pChar)
             Case 48 To 57 '0-9
@@ -349,16 +349,16 @@ Public Class Encriptacion
 
         Dim objFormateo As New Formateo
         Dim iPosicion As Integer
-        Dim dblSumaPares, dblSumaImpares, dblTotalPares As Double
+        Dim dblSumaTotal, dblSumaImpares, dblTotalPares As Double
 
         iPosicion = 0
-        dblSumaPares = 0
+        dblSumaTotal = 0
         dblTotalPares = 0
         dblSumaImpares = 0
 
         Do While iPosicion <= strCadena.Length - 1
 
-            dblSumaPares = dblSumaPares + Val(strCadena.Substring(iPosicion, 1))
+            dblSumaTotal = dblSumaTotal + Val(strCadena.Substring(iPosicion, 1))
 
             If (Val(strCadena.Substring(iPosicion, 1)) Mod 2) = 0 Then
                 dblTotalPares = dblTotalPares + Val(strCadena.Substring(iPosicion, 1))
@@ -370,7 +370,7 @@ Public Class Encriptacion
 
         Loop
 
-        Return objFormateo.Rellena_Cadena(dblSumaPares.ToString.Replace(".", ""), 8, False, "0") & "|" & objFormateo.Rellena_Cadena(dblTotalPares.ToString.Replace(".", ""), 8, False, "0") & "|" & objFormateo.Rellena_Cadena(dblSumaImpares.ToString.Replace(".", ""), 8, False, "0")
+        Return objFormateo.Rellena_Cadena(dblSumaTotal.ToString.Replace(".", ""), 8, False, "0") & "|" & objFormateo.Rellena_Cadena(dblTotalPares.ToString.Replace(".", ""), 8, False, "0") & "|" & objFormateo.Rellena_Cadena(dblSumaImpares.ToString.Replace(".", ""), 8, False, "0")
 
     End Function
 
@@ -380,8 +380,8 @@ Public Class Encriptacion
         Dim strCadenaDesEncriptada As String = ""
         Dim strCadenaTexto As String
         Dim strCadenaValidacionEncrip As String = ""
-        Dim strImpares1, strImpares2 As String
-        Dim strPares1, strPares2, strImpares3 As String
+        Dim strPares, strImpares As String
+        Dim strSumaTotal, strSumaPares, strSumaImpares As String
         Dim ArrayCadena(3) As String
 
         Dim Resultado As String
@@ -394,13 +394,13 @@ Public Class Encriptacion
 
             strCadenaEncriptada = strCadenaTexto
 
-            strImpares1 = strCadenaEncriptada.Substring(0, 8)
+            strPares = strCadenaEncriptada.Substring(0, 8)
 
             strCadenaTexto = strCadenaEncriptada.Substring(8, strCadenaEncriptada.Length - 8)
 
             strCadenaEncriptada = strCadenaTexto
 
-            strImpares2 = strCadenaEncriptada.Substring(0, 8)
+            strImpares = strCadenaEncriptada.Substring(0, 8)
 
             strCadenaTexto = strCadenaEncriptada.Substring(8, strCadenaEncriptada.Length - 8)
 
@@ -411,21 +411,21 @@ Public Class Encriptacion
 
             ArrayCadena = strCadenaTexto.Split("|")
 
-            strPares1 = ArrayCadena(0)
-            strPares2 = ArrayCadena(1)
-            strImpares3 = ArrayCadena(2)
+            strSumaTotal = ArrayCadena(0)
+            strSumaPares = ArrayCadena(1)
+            strSumaImpares = ArrayCadena(2)
 
-            If strCadenaValidacionEncrip <> strPares1 Then
+            If strCadenaValidacionEncrip <> strSumaTotal Then
                 Resultado = "0|Cadena Invalida"
                 Return Resultado
             End If
 
-            If strImpares1 <> strPares2 Then
+            If strPares <> strSumaPares Then
                 Resultado = "0|Cadena Invalida"
                 Return Resultado
             End If
 
-            If strImpares2 <> strImpares3 Then
+            If strImpares <> strSumaImpares Then
                 Resultado = "0|Cadena Invalida"
                 Return Resultado
             End If
