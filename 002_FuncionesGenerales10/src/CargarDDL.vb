@@ -478,7 +478,7 @@ Public Class CargarDDL
         '             tablas .
 
         Dim i_Tabla As Object
-        Dim FuncionesGenerales As New Validaciones
+        Dim fv As New Validaciones
 
 
         Dim OperacionDataSet As New OperacionDataSet
@@ -495,10 +495,10 @@ Public Class CargarDDL
 
             ' When the table has no data nothing is bound, and the list is not cleared here. The
             ' prompt and the selection below still run on whatever items the list already holds.
-            If FuncionesGenerales.ExisteInfoEnDATASET(Ds_Informacion, i_Tabla) = True Then
+            If fv.ExisteInfoEnDATASET(Ds_Informacion, i_Tabla) = True Then
 
                 'validacion para que exista el campo clave solicitado
-                If FuncionesGenerales.VerificaExistenciaCampo(Ds_Informacion, i_Tabla, sCampoClave) = False Then
+                If fv.VerificaExistenciaCampo(Ds_Informacion, i_Tabla, sCampoClave) = False Then
                     'Ojo, no se le puede pasar un elemento con valor en blanco, debido
                     'a que marca me causa un error, por lo cual se le pasa un cero
                     'que se va a validar cuando no se liste.
@@ -508,7 +508,7 @@ Public Class CargarDDL
                 End If
 
                 'validacion para que exista el campo Descripcion
-                If FuncionesGenerales.VerificaExistenciaCampo(Ds_Informacion, i_Tabla, sCampoDescripcion) = False Then
+                If fv.VerificaExistenciaCampo(Ds_Informacion, i_Tabla, sCampoDescripcion) = False Then
                     'Ojo, no se le puede pasar un elemento con valor en blanco, debido
                     'a que marca me causa un error, por lo cual se le pasa un cero
                     'que se va a validar cuando no se liste.

@@ -20,14 +20,14 @@ Public Class Cargar_Informacion
         End If
         ' Minutes run from 0 to 59, shown as "00" through "59".
         While (iMinutos <= 59)
-            Dim sMes As String
+            Dim sDescMin As String
             If bMostrarTitulo = False Then
-                sMes = FormateaConceroInicial(iMinutos.ToString)
+                sDescMin = FormateaConceroInicial(iMinutos.ToString)
             Else
-                sMes = FormateaConceroInicial(iMinutos.ToString) & " Minutos"
+                sDescMin = FormateaConceroInicial(iMinutos.ToString) & " Minutos"
             End If
 
-            sCadena = "Indice|" & sMes & "|S¬Minutos|" & sMes & "|S"
+            sCadena = "Indice|" & sDescMin & "|S¬Minutos|" & sDescMin & "|S"
             dsMinuto = odLlenarInfo.LlenaInfo_DataSet_String(dsMinuto, sCadena)
             iMinutos += 1
         End While

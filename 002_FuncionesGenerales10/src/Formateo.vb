@@ -123,7 +123,7 @@ Public Class Formateo
     Private Function Funcion_FormatoFecha(ByVal str_Fecha As String, ByVal int_TipoFormato As Integer, ByVal str_CaracterSeparador As String) As String
         Dim F_Funcion As New FuncionesEspecificas
         Try
-            Dim Vacio As String
+            Dim vmesCorto As String
             Dim vdia, vmes, vmes2, vano As String
             If str_Fecha.Length < 8 Then
                 Funcion_FormatoFecha = "Fecha Erronea"
@@ -133,45 +133,45 @@ Public Class Formateo
             vmes = Mid(str_Fecha, 5, 2)
             vano = Mid(str_Fecha, 1, 4)
 
-            ' A month outside "01" to "12" leaves vmes2 and Vacio as Nothing, which join as empty
+            ' A month outside "01" to "12" leaves vmes2 and vmesCorto as Nothing, which join as empty
             ' text.
             Select Case vmes
                 Case "01"
                     vmes2 = "Enero"
-                    Vacio = "Ene"
+                    vmesCorto = "Ene"
                 Case "02"
                     vmes2 = "Febrero"
-                    Vacio = "Feb"
+                    vmesCorto = "Feb"
                 Case "03"
                     vmes2 = "Marzo"
-                    Vacio = "Mar"
+                    vmesCorto = "Mar"
                 Case "04"
                     vmes2 = "Abril"
-                    Vacio = "Abr"
+                    vmesCorto = "Abr"
                 Case "05"
                     vmes2 = "Mayo"
-                    Vacio = "May"
+                    vmesCorto = "May"
                 Case "06"
                     vmes2 = "Junio"
-                    Vacio = "Jun"
+                    vmesCorto = "Jun"
                 Case "07"
                     vmes2 = "Julio"
-                    Vacio = "Jul"
+                    vmesCorto = "Jul"
                 Case "08"
                     vmes2 = "Agosto"
-                    Vacio = "Ago"
+                    vmesCorto = "Ago"
                 Case "09"
                     vmes2 = "Septiembre"
-                    Vacio = "Sep"
+                    vmesCorto = "Sep"
                 Case "10"
                     vmes2 = "Octubre"
-                    Vacio = "Oct"
+                    vmesCorto = "Oct"
                 Case "11"
                     vmes2 = "Noviembre"
-                    Vacio = "Nov"
+                    vmesCorto = "Nov"
                 Case "12"
                     vmes2 = "Diciembre"
-                    Vacio = "Dic"
+                    vmesCorto = "Dic"
             End Select
 
             Dim dia_semana As String
@@ -210,7 +210,7 @@ Public Class Formateo
                     ' Day and year are spelled out by FuncionesEspecificas.ConvierteNumeroASTexto.
                     Funcion_FormatoFecha = "a los " & F_Funcion.ConvierteNumeroASTexto(Val(vdia)) & " días de " & vmes2 & " de " & F_Funcion.ConvierteNumeroASTexto(Val(vano))
                 Case 6
-                    Funcion_FormatoFecha = vdia & str_CaracterSeparador & Vacio & str_CaracterSeparador & vano
+                    Funcion_FormatoFecha = vdia & str_CaracterSeparador & vmesCorto & str_CaracterSeparador & vano
                 Case 7
                     Funcion_FormatoFecha = "a " & vdia & " de " & vmes2 & " de " & vano
                 Case 8
@@ -234,7 +234,7 @@ Public Class Formateo
                                       , ByVal bl_Decimal As Boolean, ByVal int_Digitos As Integer) As String
         Try
             Dim int_Longitud, int_Contador, int_Diferencia, int_Cantidad_Grupos As Integer
-            Dim Mas_Mayor_Menor As String
+            Dim str_Resultado As String
             Dim Probar_punto As Integer
 
             Probar_punto = str_Porcentaje.IndexOf(",")
@@ -266,23 +266,23 @@ Public Class Formateo
                 Next
                 For int_Contador = 0 To int_Cantidad_Grupos
                     If int_Contador = 0 Then
-                        Mas_Mayor_Menor = a_ultimos3(int_Contador)
+                        str_Resultado = a_ultimos3(int_Contador)
                     Else
                         ' An empty or "-" first chunk takes no comma after it, so "123456" gives
                         ' "123,456" and "-123456" gives "-123,456".
-                        If Mas_Mayor_Menor = "-" Or Mas_Mayor_Menor.Trim.Length = 0 Then 'Si es negativo, no va la coma
-                            Mas_Mayor_Menor = Mas_Mayor_Menor & a_ultimos3(int_Contador)
+                        If str_Resultado = "-" Or str_Resultado.Trim.Length = 0 Then 'Si es negativo, no va la coma
+                            str_Resultado = str_Resultado & a_ultimos3(int_Contador)
                         Else
-                            Mas_Mayor_Menor = Mas_Mayor_Menor & "," & a_ultimos3(int_Contador) 'La coma indica los 3 digitos siguientes
+                            str_Resultado = str_Resultado & "," & a_ultimos3(int_Contador) 'La coma indica los 3 digitos siguientes
                         End If
                     End If
                 Next
             Else
                 ' An empty integer part, as in ".5", is shown as "0".
                 If str_Porcentaje.Length = 0 Then str_Porcentaje = "0"
-                Mas_Mayor_Menor = str_Porcentaje
+                str_Resultado = str_Porcentaje
             End If
-            Mas_Mayor_Menor = Mas_Mayor_Menor.TrimStart(",")
+            str_Resultado = str_Resultado.TrimStart(",")
 
             If antes.Length = 2 Then '/////LOS DECIMALES
                 ' More than two decimals are cut, not rounded, to int_Digitos characters. An
@@ -290,35 +290,35 @@ Public Class Formateo
                 ' two or fewer decimals int_Digitos is ignored and the decimals are padded to two.
                 If antes(1).Length > 2 Then
                     If bl_Decimal Then
-                        Mas_Mayor_Menor = Mas_Mayor_Menor & "." & antes(1).Substring(0, int_Digitos) & " %"
+                        str_Resultado = str_Resultado & "." & antes(1).Substring(0, int_Digitos) & " %"
                     Else
-                        Mas_Mayor_Menor = Mas_Mayor_Menor & " %"
+                        str_Resultado = str_Resultado & " %"
                     End If
                 Else
                     If bl_Decimal Then
                         If antes(1).Length = 0 Then 'Arrastre desde Corde "65."
-                            Mas_Mayor_Menor = Mas_Mayor_Menor & "." & antes(1) & "00" & " %"
+                            str_Resultado = str_Resultado & "." & antes(1) & "00" & " %"
                         Else
                             If antes(1).Length = 1 Then
-                                Mas_Mayor_Menor = Mas_Mayor_Menor & "." & antes(1) & "0" & " %"
+                                str_Resultado = str_Resultado & "." & antes(1) & "0" & " %"
                             Else
-                                Mas_Mayor_Menor = Mas_Mayor_Menor & "." & antes(1) & " %"
+                                str_Resultado = str_Resultado & "." & antes(1) & " %"
                             End If
                         End If
                     Else
-                        Mas_Mayor_Menor = Mas_Mayor_Menor & " %"
+                        str_Resultado = str_Resultado & " %"
                     End If
                 End If
             Else
                 ' No separator, or more than one, lands here and gets ".00" when bl_Decimal is
                 ' True.
                 If bl_Decimal Then
-                    Mas_Mayor_Menor = Mas_Mayor_Menor & ".00" & " %"
+                    str_Resultado = str_Resultado & ".00" & " %"
                 Else
-                    Mas_Mayor_Menor = Mas_Mayor_Menor & " %"
+                    str_Resultado = str_Resultado & " %"
                 End If
             End If
-            Return Mas_Mayor_Menor
+            Return str_Resultado
         Catch ex As Exception
             Return "Dato Invalido"
         End Try
@@ -332,7 +332,7 @@ Public Class Formateo
                                   , ByVal bl_Decimal As Boolean, ByVal int_Digitos As Integer) As String
         Try
             Dim int_Longitud, int_Contador, int_Diferencia, int_Cantidad_Grupos As Integer
-            Dim Mas_Mayor_Menor As String
+            Dim str_Resultado As String
             Dim Probar_punto As Integer
 
             Probar_punto = str_Precio.IndexOf(",")
@@ -360,52 +360,52 @@ Public Class Formateo
                 Next
                 For int_Contador = 0 To int_Cantidad_Grupos
                     If int_Contador = 0 Then
-                        Mas_Mayor_Menor = a_ultimos3(int_Contador)
+                        str_Resultado = a_ultimos3(int_Contador)
                     Else
-                        If Mas_Mayor_Menor = "-" Or Mas_Mayor_Menor.Trim.Length = 0 Then 'Si es negativo, no va la coma
-                            Mas_Mayor_Menor = Mas_Mayor_Menor & a_ultimos3(int_Contador)
+                        If str_Resultado = "-" Or str_Resultado.Trim.Length = 0 Then 'Si es negativo, no va la coma
+                            str_Resultado = str_Resultado & a_ultimos3(int_Contador)
                         Else
-                            Mas_Mayor_Menor = Mas_Mayor_Menor & "," & a_ultimos3(int_Contador) 'La coma indica los 3 digitos siguientes
+                            str_Resultado = str_Resultado & "," & a_ultimos3(int_Contador) 'La coma indica los 3 digitos siguientes
                         End If
                     End If
                 Next
             Else
                 ' An empty integer part is shown as "0".
                 If str_Precio.Length = 0 Then str_Precio = "0"
-                Mas_Mayor_Menor = str_Precio
+                str_Resultado = str_Precio
             End If
-            Mas_Mayor_Menor = Mas_Mayor_Menor.TrimStart(",")
+            str_Resultado = str_Resultado.TrimStart(",")
 
             If antes.Length = 2 Then '/////LOS DECIMALES
                 If antes(1).Length > 2 Then
                     If bl_Decimal Then
-                        Mas_Mayor_Menor = "$ " & Mas_Mayor_Menor & "." & antes(1).Substring(0, int_Digitos)
+                        str_Resultado = "$ " & str_Resultado & "." & antes(1).Substring(0, int_Digitos)
                     Else
-                        Mas_Mayor_Menor = "$ " & Mas_Mayor_Menor
+                        str_Resultado = "$ " & str_Resultado
                     End If
                 Else
                     If bl_Decimal Then
                         If antes(1).Length = 0 Then 'Arrastre desde Corde "65."
-                            Mas_Mayor_Menor = "$ " & Mas_Mayor_Menor & "." & antes(1) & "00"
+                            str_Resultado = "$ " & str_Resultado & "." & antes(1) & "00"
                         Else
                             If antes(1).Length = 1 Then
-                                Mas_Mayor_Menor = "$ " & Mas_Mayor_Menor & "." & antes(1) & "0"
+                                str_Resultado = "$ " & str_Resultado & "." & antes(1) & "0"
                             Else
-                                Mas_Mayor_Menor = "$ " & Mas_Mayor_Menor & "." & antes(1)
+                                str_Resultado = "$ " & str_Resultado & "." & antes(1)
                             End If
                         End If
                     Else
-                        Mas_Mayor_Menor = "$ " & Mas_Mayor_Menor
+                        str_Resultado = "$ " & str_Resultado
                     End If
                 End If
             Else
                 If bl_Decimal Then
-                    Mas_Mayor_Menor = "$ " & Mas_Mayor_Menor & ".00"
+                    str_Resultado = "$ " & str_Resultado & ".00"
                 Else
-                    Mas_Mayor_Menor = "$ " & Mas_Mayor_Menor
+                    str_Resultado = "$ " & str_Resultado
                 End If
             End If
-            Return Mas_Mayor_Menor
+            Return str_Resultado
         Catch ex As Exception
             Return "Dato Invalido"
         End Try
@@ -417,7 +417,7 @@ Public Class Formateo
     Public Function FormatoCantidad(ByVal str_Cantidad As String) As String
         Try
             Dim int_Longitud, int_Contador, int_Diferencia, int_Cantidad_Grupos As Integer
-            Dim Mas_Mayor_Menor As String
+            Dim str_Resultado As String
             Dim Probar_punto As Integer
 
             Probar_punto = str_Cantidad.IndexOf(",")
@@ -445,17 +445,17 @@ Public Class Formateo
                 Next
                 For int_Contador = 0 To int_Cantidad_Grupos
                     If int_Contador = 0 Then
-                        Mas_Mayor_Menor = a_ultimos3(int_Contador)
+                        str_Resultado = a_ultimos3(int_Contador)
                     Else
-                        Mas_Mayor_Menor = Mas_Mayor_Menor & "," & a_ultimos3(int_Contador)
+                        str_Resultado = str_Resultado & "," & a_ultimos3(int_Contador)
                     End If
                 Next
             Else
-                Mas_Mayor_Menor = str_Cantidad
+                str_Resultado = str_Cantidad
             End If
-            Mas_Mayor_Menor = Mas_Mayor_Menor.TrimStart(",").Replace("-,", "-")
+            str_Resultado = str_Resultado.TrimStart(",").Replace("-,", "-")
 
-            Return Mas_Mayor_Menor
+            Return str_Resultado
         Catch ex As Exception
             Return "Dato Invalido"
         End Try
@@ -468,30 +468,30 @@ Public Class Formateo
         ' This upper-casing sits outside the Try, so Nothing raises to the caller.
         str_Cadena = str_Cadena.ToUpper
         Try
-            Dim dbl_i As Double, str_Archivo As String, res As Double
+            Dim dbl_i As Double, str_Caracter As String, res As Double
             Cadena_to_Deletreo = ""
             For dbl_i = 1 To str_Cadena.Length Step 1
-                str_Archivo = Mid(str_Cadena, dbl_i, 1)
-                If str_Archivo <> "-" Then
+                str_Caracter = Mid(str_Cadena, dbl_i, 1)
+                If str_Caracter <> "-" Then
                     If dbl_i > 1 Then
                         Cadena_to_Deletreo = Cadena_to_Deletreo & "-"
                     End If
-                    If IsNumeric(str_Archivo) Then
-                        res = Val(str_Archivo)
-                        If res = 0 Then : str_Archivo = "CERO"
-                        ElseIf res = 1 Then : str_Archivo = "UNO"
-                        ElseIf res = 2 Then : str_Archivo = "DOS"
-                        ElseIf res = 3 Then : str_Archivo = "TRES"
-                        ElseIf res = 4 Then : str_Archivo = "CUATRO"
-                        ElseIf res = 5 Then : str_Archivo = "CINCO"
-                        ElseIf res = 6 Then : str_Archivo = "SEIS"
-                        ElseIf res = 7 Then : str_Archivo = "SIETE"
-                        ElseIf res = 8 Then : str_Archivo = "OCHO"
-                        ElseIf res = 9 Then : str_Archivo = "NUEVE"
+                    If IsNumeric(str_Caracter) Then
+                        res = Val(str_Caracter)
+                        If res = 0 Then : str_Caracter = "CERO"
+                        ElseIf res = 1 Then : str_Caracter = "UNO"
+                        ElseIf res = 2 Then : str_Caracter = "DOS"
+                        ElseIf res = 3 Then : str_Caracter = "TRES"
+                        ElseIf res = 4 Then : str_Caracter = "CUATRO"
+                        ElseIf res = 5 Then : str_Caracter = "CINCO"
+                        ElseIf res = 6 Then : str_Caracter = "SEIS"
+                        ElseIf res = 7 Then : str_Caracter = "SIETE"
+                        ElseIf res = 8 Then : str_Caracter = "OCHO"
+                        ElseIf res = 9 Then : str_Caracter = "NUEVE"
                         End If
-                        Cadena_to_Deletreo = Cadena_to_Deletreo & str_Archivo
+                        Cadena_to_Deletreo = Cadena_to_Deletreo & str_Caracter
                     Else
-                        Cadena_to_Deletreo = Cadena_to_Deletreo & str_Archivo
+                        Cadena_to_Deletreo = Cadena_to_Deletreo & str_Caracter
                     End If
                 End If
             Next dbl_i

@@ -7,17 +7,17 @@ Public Class FuncionesDirectorios
     Public Function VerificarCarpetas(Ruta As String) As String
         ' Returns "1" on success, or the exception message on any failure.
         Try
-            Dim largo_cadena As String, subcadenas() As String
+            Dim ruta_parcial As String, subcadenas() As String
             subcadenas = Ruta.Split("\")
             ' The path is built one segment at a time from the first segment, creating each
             ' missing level. For example, "C:\A\B" checks "C:\A" and then "C:\A\B". A path with no
             ' "\" is created as it is.
-            largo_cadena = subcadenas(0)
-            If subcadenas.Length = 1 Then IO.Directory.CreateDirectory(largo_cadena)
+            ruta_parcial = subcadenas(0)
+            If subcadenas.Length = 1 Then IO.Directory.CreateDirectory(ruta_parcial)
             For l = 1 To subcadenas.Length - 1
-                largo_cadena = largo_cadena & "\" & subcadenas(l)
-                If Not IO.Directory.Exists(largo_cadena) Then 'Verificamos que exista la carpeta, si no existe, la creamos
-                    IO.Directory.CreateDirectory(largo_cadena)
+                ruta_parcial = ruta_parcial & "\" & subcadenas(l)
+                If Not IO.Directory.Exists(ruta_parcial) Then 'Verificamos que exista la carpeta, si no existe, la creamos
+                    IO.Directory.CreateDirectory(ruta_parcial)
                 End If
             Next
             Return "1"

@@ -90,14 +90,14 @@ Public Class Validaciones
         ' Each row's checkbox or radio button is read as the second control of its cell. A tipo
         ' other than 1 or 2 counts nothing, so the result is False. A cell without that control
         ' throws here, and nothing catches it.
-        For Each ItmGuardander As GridViewRow In Dg_General.Rows
+        For Each objDataGridItem As GridViewRow In Dg_General.Rows
             Select Case int_TipoObjeto
                 Case 1 ' Case 1: representa que el tipo de objeto es checkbox
-                    If CType(ItmGuardander.Cells(Int_IndiceColumna).Controls(1), CheckBox).Checked = True Then
+                    If CType(objDataGridItem.Cells(Int_IndiceColumna).Controls(1), CheckBox).Checked = True Then
                         BdSeleccion = True
                     End If
                 Case 2 'Case 2: Representa que el tipo de objeto es RadioButon
-                    If CType(ItmGuardander.Cells(Int_IndiceColumna).Controls(1), RadioButton).Checked = True Then
+                    If CType(objDataGridItem.Cells(Int_IndiceColumna).Controls(1), RadioButton).Checked = True Then
                         BdSeleccion = True
                     End If
             End Select
@@ -117,14 +117,14 @@ Public Class Validaciones
         Dim Int_NumSelecciones As Integer
         Try
             Int_NumSelecciones = 0
-            For Each ItmGuardander As GridViewRow In Dg_General.Rows
+            For Each objDataGridItem As GridViewRow In Dg_General.Rows
                 Select Case int_TipoObjeto
                     Case 1 ' Case 1: representa que el tipo de objeto es checkbox
-                        If CType(ItmGuardander.Cells(Int_IndiceColumna).Controls(1), CheckBox).Checked = True Then
+                        If CType(objDataGridItem.Cells(Int_IndiceColumna).Controls(1), CheckBox).Checked = True Then
                             Int_NumSelecciones = Int_NumSelecciones + 1
                         End If
                     Case 2 'Case 2: Representa que el tipo de objeto es RadioButon
-                        If CType(ItmGuardander.Cells(Int_IndiceColumna).Controls(1), RadioButton).Checked = True Then
+                        If CType(objDataGridItem.Cells(Int_IndiceColumna).Controls(1), RadioButton).Checked = True Then
                             Int_NumSelecciones = Int_NumSelecciones + 1
                         End If
                 End Select
@@ -462,7 +462,7 @@ Public Class Validaciones
 #End Region
     'Función para Eliminar los Nulos en Datasets para usar el LoadDataRow
     Public Function Eliminar_Nulos_En_Dataset(ByVal ds_General As DataSet, ByVal str_Tabla As String) As DataSet
-        Dim Str_Campo As String
+        Dim TipoDato As String
         Dim Num_Tabla As Object
 
         If IsNumeric(str_Tabla) = True Then
@@ -475,8 +475,8 @@ Public Class Validaciones
         For Each Fila As DataRow In ds_General.Tables(Num_Tabla).Rows
             For Each Columna As DataColumn In ds_General.Tables(Num_Tabla).Columns
                 If Fila.IsNull(Columna.ColumnName) = True Then
-                    Str_Campo = Columna.DataType.Name
-                    Select Case Str_Campo
+                    TipoDato = Columna.DataType.Name
+                    Select Case TipoDato
                         Case "Decimal", "Int32", "Double", "Single", "Float", "Byte"
                             Fila.Item(Columna.ColumnName) = 0
                         Case "String", "Char", "nVarChar", "Memo", "Short"
